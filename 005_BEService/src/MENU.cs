@@ -4,7 +4,6 @@ using System.Data.SqlClient;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using BEService.DAL;
 using TalneTix;
-using TalneTix.Data;
 using BEService.DAL.DS_MenuTableAdapters;
 namespace BEService
 {

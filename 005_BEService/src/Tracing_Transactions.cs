@@ -1,5 +1,4 @@
 using System.Data.SqlClient;
-using BEService.DAL.DS_TracTransTableAdapters;
 
 namespace BEService
 {

@@ -1,6 +1,5 @@
 using System.Data.SqlClient;
 
-using BEService.DAL.DS_UserTableAdapters;
 using BEService;
 
 namespace BEService

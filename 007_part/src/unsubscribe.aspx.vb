@@ -20,7 +20,7 @@ Public Class Admin_VELVIRA_Unsubscribe
             Dim Address1 As String, Address2 As String, City As String, States As String, Postal As String, Country As String
             Dim Telephone As String, Fax As String, Email As String, Company As String
             Dim Title As String, Comment As String
-            Dim Updated As DateTime, IP As DateTime
+            Dim Updated As DateTime, IP As String
 
             Dim MyConnection As SqlConnection
             Dim oCmd As SqlCommand
@@ -52,7 +52,7 @@ Public Class Admin_VELVIRA_Unsubscribe
                 Postal = oDR("Postal").ToString
                 Fax = oDR("Fax").ToString
                 Updated = CDate(oDR("CreatedDate").ToString)
-                IP = CDate(oDR("IPAddress").ToString)
+                IP = oDR("IPAddress").ToString
                 Country = oDR("Country").ToString
                 oDR.Close()
 
