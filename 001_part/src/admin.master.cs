@@ -50,7 +50,7 @@ public class MP : System.Web.UI.MasterPage
             string CFG_EXT = QueryStringMngr.Add(Page, true);
 
             hlk_Security.NavigateUrl = "Users.aspx?CFG=" + CFG_EXT;
-            hlk_WebMailer.NavigateUrl = "javascript:window.open('VELVIRA.aspx')" + CFG_EXT;
+            hlk_WebMailer.NavigateUrl = "javascript:window.open('" + ResolveUrl("VELVIRA.aspx") + "?CFG=" + CFG_EXT + "')";
             // The logout link carries the current settings plus L=1.
             hlk_Logout.NavigateUrl = "Default.aspx?CFG=" + QueryStringMngr.Add(Page, "L=1");
         }

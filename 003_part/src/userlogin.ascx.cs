@@ -31,7 +31,7 @@ public partial class UserLogin : System.Web.UI.UserControl
              
                     // Passing false lets the page finish its own processing rather than stopping
                     // the request at once.
-                    Response.Redirect("../Admin/VELVIRA/WelcomePage.aspx",false);
+                    Response.Redirect("../Admin/VELVIRA/WelcomePage.aspx?CFG=" + QueryStringMngr.Add(Page, strPortalInfo), false);
                    
                 
             }

@@ -26,10 +26,11 @@ public class Admin_Admin_Page_Authentication : System.Web.UI.UserControl
         }
     }
     
-    protected void Page_Load(object sender, EventArgs e)
+    protected void Page_Init(object sender, EventArgs e)
     {
         // Only a null "UserName" session entry counts as signed out. The type-name check exempts
-        // the generated login page class, otherwise it would redirect to itself endlessly.
+        // the generated login page class, otherwise it would redirect to itself endlessly. It runs
+        // at Init, before the page's own Load reads the session.
         if (Session["UserName"] == null && Page.GetType().ToString() != "ASP.admin_default_aspx")
             Response.Redirect("Default.aspx?CFG=" + QueryStringMngr.Add(Page, "L=1"));
 
