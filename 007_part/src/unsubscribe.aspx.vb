@@ -83,7 +83,8 @@ Public Class Admin_VELVIRA_Unsubscribe
                 lblMessage.Text = "Error in unsubscribe, may be your E-Mail '" & EmailAddress & "' not in our list of subscribers."
             End If
             Dim qryString As String = ConfigurationManager.AppSettings("SubscriptWelcomePage") & "?msg=" & Server.UrlEncode(lblMessage.Text)
-            Response.Redirect(qryString)
+            ' False: ending the response here would raise ThreadAbortException into the Catch below.
+            Response.Redirect(qryString, False)
             MyConnection.Close()
 
         Catch ex As Exception
