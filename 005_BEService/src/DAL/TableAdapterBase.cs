@@ -35,11 +35,9 @@ namespace BEService.DAL
 				case "identity":
 				case "int": return typeof(int);
 				case "byte": return typeof(byte);
-				case "short": return typeof(short);
 				case "bool": return typeof(bool);
 				case "DateTime": return typeof(DateTime);
 				case "decimal": return typeof(decimal);
-				case "double": return typeof(double);
 				default: return typeof(string);
 			}
 		}
@@ -66,7 +64,6 @@ namespace BEService.DAL
 				}
 				return this._connection;
 			}
-			set { this._connection = value; }
 		}
 
 		protected SqlCommand Command(string sql, object[] args)
@@ -153,11 +150,9 @@ namespace BEService.DAL
 		{
 			if (type == typeof(int)) return DbType.Int32;
 			if (type == typeof(byte)) return DbType.Byte;
-			if (type == typeof(short)) return DbType.Int16;
 			if (type == typeof(bool)) return DbType.Boolean;
 			if (type == typeof(DateTime)) return DbType.DateTime;
 			if (type == typeof(decimal)) return DbType.Decimal;
-			if (type == typeof(double)) return DbType.Double;
 			return DbType.String;
 		}
 	}
