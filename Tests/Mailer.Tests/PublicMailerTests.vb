@@ -56,6 +56,7 @@ Public Class PublicMailerTests
         SiteClient.Sql("INSERT INTO VELVIRA_Subscribers (EmailAddress, Confirmed) VALUES (@Value, 0)", email)
         Dim site = New SiteClient().Get("RegisterConfirm.aspx?SubscriberEmail=" & Uri.EscapeDataString(email))
         Assert.Equal("?msg=Thank You for your Confirmation", Uri.UnescapeDataString(site.Url.Query))
+        Assert.Contains("Thank You for your Confirmation", site.Text)
         Assert.True(CBool(SiteClient.Sql("SELECT Confirmed FROM VELVIRA_Subscribers WHERE EmailAddress = @Value", email)))
     End Sub
 
@@ -66,10 +67,12 @@ Public Class PublicMailerTests
         SiteClient.Sql("INSERT INTO VELVIRA_SubscriberCategory (Subscriber_ID, Category_ID) SELECT SubscriberID, 1 FROM VELVIRA_Subscribers WHERE EmailAddress = @Value", email)
         Dim site = New SiteClient().Get("Admin/VELVIRA/unsubscribe.aspx?Email=" & Uri.EscapeDataString(email))
         Assert.Contains("msg=You+are+unsubcribed+succecfully", site.Url.Query)
+        Assert.Contains("You are unsubcribed succecfully", site.Text)
         Assert.Equal(1, Count("VELVIRA_Contacts", "Email", email))
         Assert.Equal(0, Count("VELVIRA_Subscribers", "EmailAddress", email))
         Assert.Equal(0, CInt(SiteClient.Sql("SELECT COUNT(*) FROM VELVIRA_SubscriberCategory WHERE Subscriber_ID NOT IN (SELECT SubscriberID FROM VELVIRA_Subscribers)")))
-        Assert.Contains("not+in+our+list+of+subscribers", site.Get("Admin/VELVIRA/unsubscribe.aspx?Email=nobody%40visitors.example").Url.Query)
+        Assert.Contains("Error in unsubscribe, may be your E-Mail &#39;nobody@visitors.example&#39; not in our list of subscribers.",
+                        site.Get("Admin/VELVIRA/unsubscribe.aspx?Email=nobody%40visitors.example").Html)
     End Sub
 
     <Fact>

@@ -3,6 +3,7 @@
 <html>
 <head><meta charset="utf-8" /><title>Contact us</title></head>
 <body>
+    <p><%: Request.QueryString["msg"] %></p>
     <form id="form1" runat="server">
         <asp:Button ID="btnArRegister" runat="server" Text="عربي" />
         <asp:Label ID="lblMessage" runat="server" />
