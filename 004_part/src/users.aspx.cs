@@ -331,12 +331,17 @@ public partial class Users : System.Web.UI.Page
                 }
             }
         }
-        catch (Exception)
+        catch (MyDALException)
         {
 
             lbl_SaveResult.Text = "User Name Already Exist.";
             this.lbl_SaveResult.Visible = true;
             this.txt_UserName.Text = "";
+        }
+        catch (Exception)
+        {
+            this.lbl_SaveResult.Text = "Error Found...";
+            this.lbl_SaveResult.Visible = true;
         }
 
 
@@ -387,6 +392,8 @@ public partial class Users : System.Web.UI.Page
             BEService.UserRoles userRoles = new BEService.UserRoles();
             BEService.RolesRights rolRigh = new BEService.RolesRights();
             BEService.UserRights user = new BEService.UserRights();
+            // The user's rights are cleared before the first chosen group's, then each group adds its own.
+            bool rightsCleared = false;
             if (userRoles.DeleteUserRolesByUserID(int.Parse(TreeView1.SelectedNode.Value.ToString())))
             {
                 for (int i = 0; i < this.CBL_Groupes.Items.Count; i++)
@@ -398,8 +405,9 @@ public partial class Users : System.Web.UI.Page
 
                         if (userRoles.Insert(int.Parse(this.CBL_Groupes.Items[i].Value.ToString()), int.Parse(TreeView1.SelectedNode.Value.ToString())))
                         {
-                            if (user.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                            if (rightsCleared || user.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value.ToString())))
                             {
+                                rightsCleared = true;
                                 DS_RolesRights.RoleRightsDataTable dt_RoleRights = rolRigh.GetRoleRightsByRoleID(int.Parse(this.CBL_Groupes.Items[i].Value.ToString()));
                                 for (int j = 0; j < dt_RoleRights.Rows.Count; j++)
                                 {
@@ -423,7 +431,8 @@ public partial class Users : System.Web.UI.Page
         }
         catch
         {
-
+            lbl_Error.Text = "Error Found...";
+            lbl_Error.Visible = true;
         }
 
     }
@@ -602,12 +611,17 @@ public partial class Users : System.Web.UI.Page
                 this.lbl_AddNewResult.Visible = true;
             }
         }
-        catch (Exception)
+        catch (MyDALException)
         {
 
             this.lbl_AddNewResult.Text = "User Name Already Exist.";
             this.lbl_AddNewResult.Visible = true;
             this.txt_AddUserName.Text = "";
+        }
+        catch (Exception)
+        {
+            this.lbl_AddNewResult.Text = "Error Found...";
+            this.lbl_AddNewResult.Visible = true;
         }
 
 

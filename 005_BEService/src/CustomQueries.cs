@@ -6,6 +6,7 @@ using System.Data.Common;
 using System.Data;
 
 using Microsoft.Practices.EnterpriseLibrary.Caching;
+using Microsoft.Practices.EnterpriseLibrary.Caching.Expirations;
 public class CustomQueries
 {
     private CustomQueries() { }
@@ -75,14 +76,14 @@ public class CustomQueries
             tableCriteria = " WHERE " + whereClause;
             strouterWhereClause = " AND ";
         }
+        // The given order comes first; ID, which is unique, only breaks its ties.
         if (!string.IsNullOrEmpty(orderBy) && orderBy.Trim().Length > 0)
-            orderClause = ", " + orderBy;
+            orderClause = orderBy + ", ";
         StringBuilder sqlQuery = new System.Text.StringBuilder();
         sqlQuery.AppendFormat("SELECT TOP {0} {1} FROM {2} ", pageSize, columns, tableName);
         sqlQuery.AppendFormat("Where ID NOT IN (SELECT TOP {0} ID FROM {1} ", maxRow, tableName);
-        sqlQuery.AppendFormat(" {0} ORDER BY ID {1})", tableCriteria, orderClause);
-        sqlQuery.AppendFormat(" {0} {1} ORDER BY ID ", strouterWhereClause, whereClause);
-        sqlQuery.AppendFormat(" {0}", orderClause);
+        sqlQuery.AppendFormat(" {0} ORDER BY {1}ID)", tableCriteria, orderClause);
+        sqlQuery.AppendFormat(" {0} {1} ORDER BY {2}ID ", strouterWhereClause, whereClause, orderClause);
         totalCount = RecordCount(string.Format("SELECT COUNT(*) FROM {0} {1}", tableName, tableCriteria));
         return ReturnQueryResult(sqlQuery.ToString());
     }
@@ -100,7 +101,8 @@ public class CustomQueries
                 Microsoft.Practices.EnterpriseLibrary.Data.Database db =
                 DatabaseFactory.CreateDatabase();
                 object ret = db.ExecuteScalar(CommandType.Text, querystr);
-                cm.Add(querystr, ret);
+                // Kept a few seconds only, so that rows added or deleted since are counted.
+                cm.Add(querystr, ret, CacheItemPriority.Normal, null, new AbsoluteTime(TimeSpan.FromSeconds(5)));
                 return (int)ret;
             }
 

@@ -298,8 +298,8 @@ namespace BEService
             try
             {
                 MenuGetParentTableAdapter table = new MenuGetParentTableAdapter();
-                // The scalar result is converted to text; a DBNull result becomes an empty string.
-                return table.SelectMasterPageByID(ID).ToString();
+                // The scalar result is converted to text; no result (null) becomes an empty string.
+                return Convert.ToString(table.SelectMasterPageByID(ID));
             }
             catch (SqlException ex)
             {

@@ -8,6 +8,7 @@ using System.Web.UI.WebControls.WebParts;
 using System.Web.UI.HtmlControls;
 using BEService.DAL;
 using Microsoft.Practices.EnterpriseLibrary.Caching;
+using Microsoft.Practices.EnterpriseLibrary.Caching.Expirations;//file caching dependency
 using TalneTix;
 using System.Data.SqlClient;
 
@@ -43,10 +44,8 @@ namespace BEService
                         DAL.DS_PagesTableAdapters.PageTableAdapter ta_Page= new DAL.DS_PagesTableAdapters.PageTableAdapter();
                         // intstyle is already a string, and calling ToString on a null value
                         // throws NullReferenceException, which is not caught here. The method
-                        // returns true whenever no SqlException occurs, even if no page matched
-                        // intID.
-                        ta_Page.UpdatePage(relativepagename,strname,strtitle,strdesc,strkeyword,intstyle.ToString(),straddheadtage, intlang,intID,strimg);
-                       return true;
+                        // returns false when no page matched intID.
+                       return ta_Page.UpdatePage(relativepagename,strname,strtitle,strdesc,strkeyword,intstyle.ToString(),straddheadtage, intlang,intID,strimg) > 0;
                     }catch (SqlException Ex)
                     {
                         LogError.WriteToDataBase(Ex.Message, "TalneTixDAL", "Admin",Ex.Number, Ex.StackTrace, this.ToString(), "Page management");

@@ -54,18 +54,23 @@ namespace TalneTix
     }
 
     /// <summary>
-    /// Reversible encryption of user passwords (AES), with the key from the appSetting
-    /// "DataProtectionKey". The same text always gives the same cipher text, so a stored
+    /// Reversible encryption of user passwords (AES), and keyed hashes (Sign), with the key from the
+    /// appSetting "DataProtectionKey". The same text always gives the same cipher text, so a stored
     /// password can be compared with an encrypted entry.
     /// </summary>
     public static class DataProtection
     {
-        private static SymmetricAlgorithm Algorithm()
+        private static byte[] Key()
         {
             string key = ConfigurationManager.AppSettings["DataProtectionKey"];
             if (string.IsNullOrEmpty(key))
                 throw new ConfigurationErrorsException("The appSetting DataProtectionKey is not set.");
-            byte[] hash = SHA256.Create().ComputeHash(Encoding.UTF8.GetBytes(key));
+            return Encoding.UTF8.GetBytes(key);
+        }
+
+        private static SymmetricAlgorithm Algorithm()
+        {
+            byte[] hash = SHA256.Create().ComputeHash(Key());
             Aes aes = Aes.Create();
             aes.Key = hash;
             aes.IV = MD5.Create().ComputeHash(hash);
@@ -87,6 +92,18 @@ namespace TalneTix
             {
                 byte[] cipher = Convert.FromBase64String(text);
                 return Encoding.UTF8.GetString(aes.CreateDecryptor().TransformFinalBlock(cipher, 0, cipher.Length));
+            }
+        }
+
+        /// <summary>
+        /// A keyed hash (HMAC-SHA256 under the same key) of the text, in Base64: a link that carries
+        /// it with the text, such as a subscription confirmation, can't be made for another text.
+        /// </summary>
+        public static string Sign(string text)
+        {
+            using (HMACSHA256 hmac = new HMACSHA256(Key()))
+            {
+                return Convert.ToBase64String(hmac.ComputeHash(Encoding.UTF8.GetBytes(text ?? "")));
             }
         }
     }

@@ -9,6 +9,7 @@ using System.Web.UI.HtmlControls;
 using TalneTix;
 using BEService.DAL;
 using Microsoft.Practices.EnterpriseLibrary.Caching;
+using Microsoft.Practices.EnterpriseLibrary.Caching.Expirations;//file caching dependency
 using System.Data.SqlClient;
 using System.EnterpriseServices;
 using BEService.DAL.DS_VoteTableAdapters;

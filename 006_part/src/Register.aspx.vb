@@ -21,6 +21,7 @@ Partial Public Class ArRegister
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim sqlConnection As SqlConnection = Nothing
         Try
             ' The forwarded-for header is preferred over the socket address. It is stored exactly
             ' as received, so it may hold several comma-separated addresses.
@@ -32,7 +33,6 @@ Partial Public Class ArRegister
                 Dim Da As SqlDataAdapter
                 Dim dsDataSet As DataSet
                 Dim Connectionstring As String
-                Dim sqlConnection As SqlConnection
                 Connectionstring = ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
                 sqlConnection = New SqlConnection(Connectionstring)
                 sqlConnection.Open()
@@ -65,16 +65,18 @@ Partial Public Class ArRegister
             ' row.
             ErrorID = BEService.ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:ArRegister.aspx:Load", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & ErrorID.ToString
+        Finally
+            If sqlConnection IsNot Nothing Then sqlConnection.Close()
         End Try
     End Sub
 
     Protected Sub btnSubmit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
+        Dim SqlConnection1 As SqlConnection = Nothing
         Try
             ' Unchecked means a contact request. Checked means a subscription with chosen
             ' categories.
             If Not CheckBox1.Checked Then
                 Dim connectionstring As String
-                Dim SqlConnection1 As SqlConnection
                 Dim sSqlCmd As String
                 Dim Email As String
                 Dim ToEmailAddress As MailAddress
@@ -165,7 +167,6 @@ Partial Public Class ArRegister
             Else
                 'The client needs registeration.
                 Dim connectionstring As String
-                Dim SqlConnection1 As SqlConnection
                 Dim sSqlCmd As String
                 Dim maxCount As Integer
                 Dim Command As SqlCommand
@@ -184,9 +185,9 @@ Partial Public Class ArRegister
                     lblMessage.Text = "هذا البريد الألكتروني موجود"
                 Else
                     VELVIRAObject.InsertSubsciber(txtTitle.Text.Trim, txtFirstName.Text, txtCompany.Text, txtTelephone.Text, txtEmail.Text, txtComment.Text, 0, txtLastName.Text, txtAddress1.Text, txtAddress2.Text, txtCity.Text, txtState.Text, txtPostal.Text, txtFax.Text, sIPAddress, ddlCountries.SelectedValue)
-                    ' The highest SubscriberID is taken as the id of the row InsertSubsciber just
-                    ' added. The category links below use that id.
-                    Command.CommandText = "Select Max(SubscriberID) from VELVIRA_Subscribers"
+                    ' The id of the row InsertSubsciber just added, found by its address (checked
+                    ' as new above). The category links below use that id.
+                    Command.CommandText = "Select Max(SubscriberID) from VELVIRA_Subscribers Where EmailAddress = @EmailAddress"
 
                     Dim subscriberMaxID As Integer
                     subscriberMaxID = Command.ExecuteScalar
@@ -280,7 +281,7 @@ Partial Public Class ArRegister
                         Dim message2 As String
                         message2 = ds2.Tables(0).Rows(0).Item("RespondBody").ToString
 
-                        lnkconfirm.NavigateUrl = ConfigurationManager.AppSettings("WebSiteURL") + "RegisterConfirm.aspx?SubscriberEmail=SubEmail".Replace("SubEmail", Server.UrlEncode(txtEmail.Text))
+                        lnkconfirm.NavigateUrl = ConfigurationManager.AppSettings("WebSiteURL") + "RegisterConfirm.aspx?SubscriberEmail=SubEmail".Replace("SubEmail", Server.UrlEncode(txtEmail.Text)) + "&Code=" + Server.UrlEncode(TalneTix.DataProtection.Sign(txtEmail.Text))
 
                         Dim CompleteResponse As String
                         ' The link is HTML-encoded because it sits inside an href attribute of the
@@ -308,6 +309,8 @@ Partial Public Class ArRegister
                         mailMsg2.IsBodyHtml = True
                         mailMsg2.Body = CompleteResponse
                         smtpServer2.Send(mailMsg2)
+                        ' Disposing the message closes its attachment files.
+                        mailMsg2.Dispose()
 
                         ResetControls()
                     Else
@@ -322,6 +325,8 @@ Partial Public Class ArRegister
             Dim ErrorID As Integer
             ErrorID = BEService.ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:ArRegister.aspx:btnSubmit_Click", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & ErrorID.ToString
+        Finally
+            If SqlConnection1 IsNot Nothing Then SqlConnection1.Close()
         End Try
     End Sub
     ''' <summary>
@@ -352,7 +357,7 @@ Partial Public Class ArRegister
 
     Protected Sub btnArRegister_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnArRegister.Click
         Try
-            Response.Redirect("Register.aspx")
+            Response.Redirect("Register.aspx", False)
         Catch ex As Exception
             Dim ErrorID As Integer
             ErrorID = BEService.ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:ArRegister.aspx:btnArRegister_Click", "VELVIRA User")

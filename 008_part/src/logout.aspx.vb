@@ -6,6 +6,8 @@ Partial Class logout
     Dim errLog As New ErrorLog
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
+            ' Ends the signed-in session: the admin pages ask for its UserName.
+            Session.Abandon()
             ' Passing False avoids the ThreadAbortException that ending the response would raise
             ' here.
             Response.Redirect("/VELVIRA/admin/default.aspx", False)

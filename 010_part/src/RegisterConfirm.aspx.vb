@@ -6,6 +6,7 @@ Partial Public Class RegisterConfirm
 
     Dim Errlog As New BEService.ErrorLog
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim SqlCon As System.Data.SqlClient.SqlConnection = Nothing
         Try
             Dim linkAddress As String
             Dim EmailAddress As String = Request.Params("SubscriberEmail")
@@ -13,7 +14,7 @@ Partial Public Class RegisterConfirm
             Dim intRowAffected As Integer
 
             Dim SqlConn As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
-            Dim SqlCon As New System.Data.SqlClient.SqlConnection(SqlConn)
+            SqlCon = New System.Data.SqlClient.SqlConnection(SqlConn)
             Dim SqlCmd As System.Data.SqlClient.SqlCommand
             Dim strSQL As String
 
@@ -25,7 +26,8 @@ Partial Public Class RegisterConfirm
 
             SqlCmd.CommandText = strSQL
             intRowAffected = CInt(SqlCmd.ExecuteScalar())
-            If intRowAffected > 0 Then
+            ' Only the mailed link confirms: its Code is the keyed hash of the address.
+            If intRowAffected > 0 AndAlso Request.Params("Code") = TalneTix.DataProtection.Sign(EmailAddress) Then
                 strSQL = "Update VELVIRA_Subscribers Set Confirmed = 1 Where EmailAddress = @EmailAddress"
                 SqlCmd.CommandText = strSQL
                 intRowAffected = SqlCmd.ExecuteNonQuery()
@@ -47,6 +49,8 @@ Partial Public Class RegisterConfirm
         Catch ex As Exception
             Dim ErrCode As Integer = BEService.ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:RegisterConfirm.aspx:Page_Load", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & ErrCode.ToString()
+        Finally
+            If SqlCon IsNot Nothing Then SqlCon.Close()
         End Try
     End Sub
 

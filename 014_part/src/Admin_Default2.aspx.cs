@@ -10,9 +10,11 @@ using System.Web.SessionState;
 
 public partial class Admin_Default2 : System.Web.UI.Page {
     /// <summary>
-    /// Empty by design; ASP.NET still binds it via AutoEventWireup, so removing it changes nothing.
+    /// The master's Logout link comes here with L=1 in CFG: that ends the signed-in session.
     /// </summary>
     protected void Page_Load(object sender, EventArgs e) {
+        if (!IsPostBack && QueryStringMngr.GetValue(this, "L") == "1")
+            Session.Abandon();
     }
     /// <summary>
     /// Wired from markup; deleting it requires removing the OnLoad attribute too.

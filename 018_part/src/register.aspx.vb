@@ -23,6 +23,7 @@ Public Class Register
     Dim sIPAddress As String
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim MyConnection As SqlClient.SqlConnection = Nothing
         Try
             ' The forwarded header is preferred when present. It can carry a comma-separated list
             ' of addresses, and it is stored exactly as received. REMOTE_ADDR is used only when
@@ -37,7 +38,6 @@ Public Class Register
             ' them.
             If Not IsPostBack Then
                 Dim MyConnectionString As String
-                Dim MyConnection As SqlClient.SqlConnection
                 Dim MySelectQuery As String
                 Dim MyCommand As SqlClient.SqlDataAdapter
                 Dim MyData As DataSet
@@ -79,16 +79,18 @@ Public Class Register
             ' logged entry.
             Dim DB_ID As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:Register.aspx:Page_Load", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & DB_ID.ToString
+        Finally
+            If MyConnection IsNot Nothing Then MyConnection.Close()
         End Try
     End Sub
 
     Protected Sub btnRegister_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRegister.Click
+        Dim MyConnection As SqlClient.SqlConnection = Nothing
         Try
             ' Unchecked means inquiry and checked means subscription. Each branch opens its own
             ' connection.
             If CheckBox1.Checked = False Then
                 Dim MyConnectionString As String
-                Dim MyConnection As SqlClient.SqlConnection
                 Dim MySelectQuery As String
                 Dim Command As SqlCommand
                 Dim ReturnValue As Integer
@@ -209,7 +211,6 @@ Public Class Register
 
             Else
                 Dim MyConnectionString As String
-                Dim MyConnection As SqlClient.SqlConnection
                 Dim MySelectQuery As String
                 Dim Command As SqlCommand
                 Dim ReturnValue As Integer
@@ -247,9 +248,8 @@ Public Class Register
                     Dim i As Integer
                     ' Get the Subscriber ID
                     Dim SubscriberID As Integer
-                    ' The highest SubscriberID is taken as the new subscriber's ID. This relies on
-                    ' the row from InsertSubsciber being the latest one.
-                    Command.CommandText = "Select Max(SubscriberID) from VELVIRA_Subscribers"
+                    ' The new subscriber's ID, found by the address that was checked as new above.
+                    Command.CommandText = "Select Max(SubscriberID) from VELVIRA_Subscribers Where EmailAddress = @Email"
                     SubscriberID = CType(Command.ExecuteScalar(), Integer)
 
                     ' Insert the data in the Database for the categories selected
@@ -351,7 +351,7 @@ Public Class Register
                         AutoRespond_Body = MyData1.Tables(0).Rows(0).Item("RespondBody").ToString
 
                         'hyper link with press confirm
-                        lnkconfirm.NavigateUrl = ConfigurationManager.AppSettings("WebSiteURL") & "RegisterConfirm.aspx?SubscriberEmail=SubEmail".Replace("SubEmail", Server.UrlEncode(txtEmail.Text))
+                        lnkconfirm.NavigateUrl = ConfigurationManager.AppSettings("WebSiteURL") & "RegisterConfirm.aspx?SubscriberEmail=SubEmail".Replace("SubEmail", Server.UrlEncode(txtEmail.Text)) & "&Code=" & Server.UrlEncode(TalneTix.DataProtection.Sign(txtEmail.Text))
                         ' The URL is HTML-encoded because it sits inside an href attribute of an
                         ' HTML body.
                         Dim preBody As String = FirstMessageHeader & AutoRespond_Body & "<br><hr color=#808080 size=4>" & "Please <a href=""" & Server.HtmlEncode(lnkconfirm.NavigateUrl) & """>Click here</a> to confirm."
@@ -383,6 +383,8 @@ Public Class Register
                             Dim DB_ID As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:Register.aspx:btnRegister_Click", "VELVIRA User")
                             lblMessage.Text = lblMessage.Text & "<br>" & ex.Message & " ::: Technical Info No.:" & DB_ID.ToString
                         End Try
+                        ' Disposing the message closes its attachment files.
+                        AutoRespond_MyMessage.Dispose()
 
                         ResetControls()
                     Else
@@ -403,6 +405,8 @@ Public Class Register
         Catch ex As Exception
             Dim DB_ID As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:Register.aspx:btnRegister_Click", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & DB_ID.ToString
+        Finally
+            If MyConnection IsNot Nothing Then MyConnection.Close()
         End Try
 
 
@@ -448,7 +452,7 @@ Public Class Register
 
     Protected Sub btnArRegister_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnArRegister.Click
         Try
-            Response.Redirect("ArRegister.aspx")
+            Response.Redirect("ArRegister.aspx", False)
         Catch ex As Exception
             Dim DB_ID As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:Register.aspx:btnArRegister_Click", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & DB_ID.ToString

@@ -9,6 +9,7 @@ Partial Class createTemplate
     Private errLog As New BEService.ErrorLog
 
     Protected Sub Createbtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Createbtn.Click
+        Dim myConnection As SqlConnection = Nothing
 
         Try
 
@@ -19,7 +20,7 @@ Partial Class createTemplate
 
 
                 Dim conStr As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
-                Dim myConnection As New SqlConnection(conStr)
+                myConnection = New SqlConnection(conStr)
                 myConnection.Open()
 
                 'check if template exist
@@ -43,13 +44,16 @@ Partial Class createTemplate
                 myCMD.Parameters.AddWithValue("@TemplateName", Templatetxt.Text)
                 myCMD.ExecuteNonQuery()
                 myConnection.Close()
-                Response.Redirect("manageTemplates.aspx")
+                ' False: ending the response here would raise ThreadAbortException into the Catch below.
+                Response.Redirect("manageTemplates.aspx", False)
             End If
 
         Catch ex As Exception
             ' The returned log ID is shown to the user as the reference number.
             Dim ErrID As Integer = errLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:CreateTemplate.aspx:Createbtn_Click", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & ErrID.ToString
+        Finally
+            If myConnection IsNot Nothing Then myConnection.Close()
         End Try
 
     End Sub

@@ -93,6 +93,7 @@ public class ContentTests : Db
 
         Assert.Equal(root, Id(Row(menu.GetHOMEID(), "ID", home)["MenuID"]));
         Assert.Equal("Site.master", menu.GetMasterPageByID(home));
+        Assert.Equal("", menu.GetMasterPageByID(-1));
         Assert.Contains(style, Column(menu.GetStyles(), "Name"));
         Assert.Equal(new[] { "En", "Ar" }, Column(menu.GetLanguages(), "Name").Take(2));
         Assert.Equal(new[] { a, b }, Ids(menu.GetMenuByIDs(root, 0, 0)));
@@ -130,7 +131,7 @@ public class ContentTests : Db
         Assert.True(contents.Insert(part, 2, 1));
         int[] ids = Ids(contents.Search("PartID = " + part, "ID"));
         Assert.Equal(new[] { "WebMailer", "Security" }, Column(contents.GetPartContent(page, part), "ControlName"));
-        Assert.Equal(new[] { ids[1] }, Ids(contents.GetPartContentPage("PartID = " + part, "IndexOrder", 1, 1)));
+        Assert.Equal(new[] { ids[0] }, Ids(contents.GetPartContentPage("PartID = " + part, "IndexOrder", 1, 1))); // by IndexOrder, then ID
         int total;
         Assert.Contains(ids[0], Ids(contents.GetPage(0, 100000, out total)));
         Assert.True(total >= 2);

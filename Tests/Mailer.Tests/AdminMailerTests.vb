@@ -102,6 +102,7 @@ Public Class AdminMailerTests
         Assert.Contains("Please, enter Template name", site.Post("Templatetxt", "", "CuteEditor1", "<p>x</p>", "Createbtn", "Create").Text)
         site.Post("Templatetxt", name, "CuteEditor1", "<p>Dear reader</p>", "Createbtn", "Create")
         Assert.EndsWith("/Admin/VELVIRA/manageTemplates.aspx", site.Url.ToString())
+        Assert.Equal(0, CInt(SiteClient.Sql("SELECT COUNT(*) FROM ErrorLog WHERE Source = @Value", "VELVIRA:CreateTemplate.aspx:Createbtn_Click")))
         Dim templateId = Id("SELECT TemplateID FROM VELVIRA_Templates WHERE TemplateName = @Value", name)
         Assert.Contains("EditTemplate.aspx?TemplateID=" & templateId & """", site.Html)
         Assert.Contains("The Template Name Already Exists", New SiteClient().Get(Pages & "createTemplate.aspx").Post("Templatetxt", name, "Createbtn", "Create").Text)

@@ -51,13 +51,18 @@ Public Class PublicMailerTests
     End Sub
 
     <Fact>
-    Public Sub RegisterConfirm_ConfirmsTheSubscriber()
+    Public Sub RegisterConfirm_ConfirmsTheSubscriber_FromTheMailedLinkOnly()
         Dim email = SiteClient.Unique("confirm") & "@visitors.example"
-        SiteClient.Sql("INSERT INTO VELVIRA_Subscribers (EmailAddress, Confirmed) VALUES (@Value, 0)", email)
-        Dim site = New SiteClient().Get("RegisterConfirm.aspx?SubscriberEmail=" & Uri.EscapeDataString(email))
+        Dim confirmed = "SELECT Confirmed FROM VELVIRA_Subscribers WHERE EmailAddress = @Value"
+        Subscribe("Register.aspx", "txtcompany", "btnRegister", email)
+        Call New SiteClient().Get("RegisterConfirm.aspx?SubscriberEmail=" & Uri.EscapeDataString(email))
+        Assert.False(CBool(SiteClient.Sql(confirmed, email)))
+
+        Dim welcome = SiteClient.Mails().Single(Function(m) m.Contains("To: " & email) AndAlso m.Contains("Subject: Welcome to our newsletter"))
+        Dim site = New SiteClient().Get(Net.WebUtility.HtmlDecode(Text.RegularExpressions.Regex.Match(welcome, "href=""([^""]+)""").Groups(1).Value))
         Assert.Equal("?msg=Thank You for your Confirmation", Uri.UnescapeDataString(site.Url.Query))
         Assert.Contains("Thank You for your Confirmation", site.Text)
-        Assert.True(CBool(SiteClient.Sql("SELECT Confirmed FROM VELVIRA_Subscribers WHERE EmailAddress = @Value", email)))
+        Assert.True(CBool(SiteClient.Sql(confirmed, email)))
     End Sub
 
     <Fact>
@@ -76,9 +81,12 @@ Public Class PublicMailerTests
     End Sub
 
     <Fact>
-    Public Sub Logout_GoesToTheSignInPage()
-        Dim site = New SiteClient().Get("logout.aspx")
+    Public Sub Logout_EndsTheSession_AndGoesToTheSignInPage()
+        Dim site = New SiteClient().Get("Admin/Default.aspx").Post("txt_UserName", "admin", "txt_password", "admin", "btn_login", "Login")
+        Assert.Contains("Welcome admin", site.Text)
+        site.Get("logout.aspx")
         Assert.EndsWith("/VELVIRA/admin/default.aspx", site.Url.ToString())
         Assert.Contains("btn_login", site.Html)
+        Assert.Contains("/Admin/Default.aspx", site.Get("Admin/Users.aspx?CFG=BE%3d1").Url.ToString())
     End Sub
 End Class

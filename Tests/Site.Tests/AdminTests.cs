@@ -1,4 +1,5 @@
 using System.Linq;
+using System.Text.RegularExpressions;
 using Xunit;
 
 public class SignInTests
@@ -16,6 +17,7 @@ public class SignInTests
         Assert.Contains("admin", site.Get("Admin/Users.aspx?CFG=BE%3d1").Text);
         Assert.Contains("Contact-us history", site.Get("Admin/VELVIRA.aspx?CFG=BE%3d1").Text);
         Assert.Contains("Login", site.Get("Admin/Default.aspx?CFG=BE%3d1%3bL%3d1").Html);
+        Assert.Contains("/Admin/Default.aspx", site.Get("Admin/Users.aspx?CFG=BE%3d1").Url.ToString()); // signed out
     }
 
     [Fact]
@@ -77,8 +79,12 @@ public class UsersPage
         Assert.DoesNotMatch("cbl_UserRights\\$0\" checked", site.Html);
         Assert.Matches("cbl_UserRights\\$1\" checked", site.Html);
 
-        // The group's rights replace the user's own; a non-admin sees no admin buttons.
-        site.Post("btn_AddtoRoles", "Groups").Post("CBL_Groupes$0", "1", "Button1", "Save");
+        // The groups' rights together replace the user's own; a non-admin sees no admin buttons.
+        string readers = SiteClient.Unique("readers");
+        string readersId = SiteClient.Sql("INSERT INTO Roles (Name) VALUES (@Value); SELECT SCOPE_IDENTITY()", readers).ToString();
+        site.Post("btn_AddtoRoles", "Groups");
+        string readersBox = "CBL_Groupes$" + Regex.Match(site.Html, "CBL_Groupes\\$(\\d+)\"[^>]*><label[^>]*>" + readers + "<").Groups[1].Value;
+        site.Post("CBL_Groupes$0", "1", readersBox, readersId, "Button1", "Save");
         Assert.Equal(2, SiteClient.Sql("SELECT COUNT(*) FROM UserRights r JOIN Users u ON u.ID = r.UserID WHERE u.UserName = @Value", renamed));
         Assert.Contains("Administrators", site.Post("btn_MemperOff", "Member Of").Text);
         var user = new SiteClient().SignIn(renamed, "pw2");

@@ -1,5 +1,6 @@
 // Stand-in for Enterprise Library's Data and Caching application blocks, which no package registry
-// serves: a SqlClient database and an in-memory cache with only the members CustomQueries calls.
+// serves: a SqlClient database and an in-memory cache (with absolute-time expiry) with only the
+// members CustomQueries calls.
 using System.Collections.Generic;
 using System.Configuration;
 using System.Data;
@@ -70,6 +71,18 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
 
 namespace Microsoft.Practices.EnterpriseLibrary.Caching
 {
+    using Microsoft.Practices.EnterpriseLibrary.Caching.Expirations;
+
+    public enum CacheItemPriority
+    {
+        Normal
+    }
+
+    /// <summary>What would refresh an expired item; this cache calls none.</summary>
+    public interface ICacheItemRefreshAction
+    {
+    }
+
     public static class CacheFactory
     {
         private static readonly CacheManager defaultManager = new CacheManager();
@@ -80,25 +93,56 @@ namespace Microsoft.Practices.EnterpriseLibrary.Caching
         }
     }
 
-    /// <summary>An in-memory cache for the process; items added without an expiration stay.</summary>
+    /// <summary>
+    /// An in-memory cache for the process. An item that has expired counts as absent for Contains;
+    /// GetData still gives it until Add replaces it, so a Contains then GetData never finds it gone.
+    /// </summary>
     public class CacheManager
     {
-        private readonly Dictionary<string, object> items = new Dictionary<string, object>();
+        private readonly Dictionary<string, KeyValuePair<object, ICacheItemExpiration[]>> items = new Dictionary<string, KeyValuePair<object, ICacheItemExpiration[]>>();
 
         public bool Contains(string key)
         {
-            lock (this.items) return this.items.ContainsKey(key);
+            KeyValuePair<object, ICacheItemExpiration[]> item;
+            lock (this.items)
+                return this.items.TryGetValue(key, out item) && !System.Array.Exists(item.Value, expiration => expiration.HasExpired());
         }
 
         public object GetData(string key)
         {
-            object value;
-            lock (this.items) return this.items.TryGetValue(key, out value) ? value : null;
+            KeyValuePair<object, ICacheItemExpiration[]> item;
+            lock (this.items) return this.items.TryGetValue(key, out item) ? item.Key : null;
         }
 
-        public void Add(string key, object value)
+        public void Add(string key, object value, CacheItemPriority scavengingPriority, ICacheItemRefreshAction refreshAction, params ICacheItemExpiration[] expirations)
         {
-            lock (this.items) this.items[key] = value;
+            lock (this.items) this.items[key] = new KeyValuePair<object, ICacheItemExpiration[]>(value, expirations);
+        }
+    }
+}
+
+namespace Microsoft.Practices.EnterpriseLibrary.Caching.Expirations
+{
+    using System;
+
+    public interface ICacheItemExpiration
+    {
+        bool HasExpired();
+    }
+
+    /// <summary>Expires once the time span given, counted from its creation, has passed.</summary>
+    public class AbsoluteTime : ICacheItemExpiration
+    {
+        private readonly DateTime expires;
+
+        public AbsoluteTime(TimeSpan timeFromNow)
+        {
+            this.expires = DateTime.UtcNow + timeFromNow;
+        }
+
+        public bool HasExpired()
+        {
+            return DateTime.UtcNow >= this.expires;
         }
     }
 }

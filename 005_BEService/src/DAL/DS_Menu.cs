@@ -204,10 +204,10 @@ namespace BEService.DAL.DS_MenuTableAdapters
 			return this.Fill(new DS_Menu.MenuGetParentDataTable(), "SELECT Menu.ID, Menu.PageID, Menu.Parent, Page.Name FROM Menu INNER JOIN Page ON Menu.PageID = Page.ID ORDER BY Page.Name");
 		}
 
-		/// <summary>The master page of the style of page ID (Page.Style holds a Style ID); DBNull when there is none.</summary>
+		/// <summary>The master page of the style of page ID (Page.Style holds a Style ID); null when there is none.</summary>
 		public virtual object SelectMasterPageByID(int ID)
 		{
-			return this.Scalar("SELECT MasterPage FROM Style WHERE ID = (SELECT Style FROM Page WHERE ID = @ID)", "@ID", ID) ?? System.DBNull.Value;
+			return this.Scalar("SELECT MasterPage FROM Style WHERE ID = (SELECT Style FROM Page WHERE ID = @ID)", "@ID", ID);
 		}
 	}
 
