@@ -309,7 +309,7 @@ CREATE TABLE VELVIRA_NewsHistory (
 	NewsFrom nvarchar(200) NULL,
 	NewsTo nvarchar(max) NULL,
 	NewsSubject nvarchar(300) NULL,
-	NewsBody nvarchar(max) NOT NULL DEFAULT '',
-	NewsAttach nvarchar(max) NOT NULL DEFAULT ''
+	NewsBody nvarchar(max) NULL,
+	NewsAttach nvarchar(max) NULL
 );
 GO

@@ -12,6 +12,7 @@ Public Class Admin_VELVIRA_Unsubscribe
     Dim ErrLog As New BEService.ErrorLog
     Dim velviraObj As New BEService.VELVIRA
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim MyConnection As SqlConnection = Nothing
         Try
 
             Dim EmailAddress As String = Request.Params("Email")
@@ -22,7 +23,6 @@ Public Class Admin_VELVIRA_Unsubscribe
             Dim Title As String, Comment As String
             Dim Updated As DateTime, IP As String
 
-            Dim MyConnection As SqlConnection
             Dim oCmd As SqlCommand
             Dim sSql As String
             Dim oDR As SqlDataReader
@@ -88,9 +88,13 @@ Public Class Admin_VELVIRA_Unsubscribe
             MyConnection.Close()
 
         Catch ex As Exception
+            ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:unsubscribe.aspx:Page_Load", "VELVIRA User")
             lblMessage.Text = "Error in unsubscribe, may be you are not in our list of subscribers."
             Dim qryString As String = ConfigurationManager.AppSettings("SubscriptWelcomePage") & "?msg=" & Server.UrlEncode(lblMessage.Text)
             Response.Redirect(qryString)
+        Finally
+            ' Closing the connection also closes its reader.
+            If MyConnection IsNot Nothing Then MyConnection.Close()
         End Try
     End Sub
 

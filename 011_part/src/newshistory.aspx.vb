@@ -58,9 +58,10 @@ Public Class NewsHistory
 
 
     Protected Sub DgNewsHistory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DgNewsHistory.SelectedIndexChanged
+        Dim conn As System.Data.SqlClient.SqlConnection = Nothing
         Try
             Dim ConnStr As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
-            Dim conn As New System.Data.SqlClient.SqlConnection(ConnStr)
+            conn = New System.Data.SqlClient.SqlConnection(ConnStr)
             Dim cmd As New SqlCommand("Delete From VELVIRA_NewsHistory Where NewsID = @NewsID", conn)
             cmd.Parameters.AddWithValue("@NewsID", DgNewsHistory.SelectedDataKey.Value)
             conn.Open()
@@ -85,6 +86,8 @@ Public Class NewsHistory
         Catch ex As Exception
             Dim i As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:NewsHistory.aspx:DgNewsHistory_SelectedIndexChanged", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & i.ToString
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
 

@@ -72,13 +72,13 @@ Public Class NewsDetails
 
                 ' An empty attachment list fills lblNewsAttach, while a non-empty one fills
                 ' lblAttachments, so only one of the two labels gets text.
-                If DSAllNews.Tables(0).Rows(0).Item("NewsAttach") = "" Then
+                If DSAllNews.Tables(0).Rows(0).Item("NewsAttach").ToString() = "" Then
                     lblNewsAttach.Text = "No Attached Files"
                 Else
                     lblAttachments.Text = Server.HtmlEncode(DSAllNews.Tables(0).Rows(0).Item("NewsAttach").ToString())
                 End If
 
-                If DSAllNews.Tables(0).Rows(0).Item("NewsBody") = "" Then
+                If DSAllNews.Tables(0).Rows(0).Item("NewsBody").ToString() = "" Then
                     lblNewsBody.Text = "No Body for this NewsLetter"
                 Else
                     lblBody.Text = DSAllNews.Tables(0).Rows(0).Item("NewsBody").ToString()

@@ -7,6 +7,9 @@ Partial Public Class manageCategories
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
+            ' Load runs before the control events of a postback, so any message those handlers set
+            ' is shown after this clearing, and so is a message set below on the first load.
+            lblMessage.Text = ""
             If Not Page.IsPostBack Then
                 Dim ConString As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
                 Dim Sq As String
@@ -18,25 +21,23 @@ Partial Public Class manageCategories
                 oda1.Fill(ds1)
                 If ds1.Tables(0).Rows.Count > 0 Then
                     For i = 0 To ds1.Tables(0).Rows.Count - 1
-                        ' Only the second column of each Language row is added. It becomes both
-                        ' the text and the value of the item, which is why the first-load query
-                        ' filters by name.
-                        cmbLanguages.Items.Add(ds1.Tables(0).Rows(i).Item(1).ToString())
+                        ' Each item shows the language's name (second column) and holds its ID
+                        ' (first column), which the queries and handlers below use.
+                        cmbLanguages.Items.Add(New ListItem(ds1.Tables(0).Rows(i).Item(1).ToString(), ds1.Tables(0).Rows(i).Item(0).ToString()))
                     Next
                 Else
                     Me.lblMessage.Text = "No Language has been added"
                 End If
-                ' This query matches the language by name. The other handlers match by Language_ID
-                ' from the list position, so both ways must point to the same language.
+                ' This query, like the other handlers, matches the language by the ID the list holds.
                 Dim SqlString As String = "SELECT dbo.VELVIRA_Categories.*" _
                                     & " FROM dbo.Language INNER JOIN" _
                                     & " dbo.VELVIRA_Categories ON dbo.Language.ID = dbo.VELVIRA_Categories.Language_ID" _
-                                    & " where dbo.Language.Name = @Name"
+                                    & " where dbo.Language.ID = @LanguageID"
                 ' Fill Datagrid with Records
                 Dim oda As New SqlClient.SqlDataAdapter(SqlString, SqlCon)
                 ' On the first request the list selects its first entry by default, so the grid
                 ' opens showing that language's categories.
-                oda.SelectCommand.Parameters.AddWithValue("@Name", cmbLanguages.SelectedValue)
+                oda.SelectCommand.Parameters.AddWithValue("@LanguageID", cmbLanguages.SelectedValue)
                 Dim ds As New DataSet
                 oda.Fill(ds)
                 If ds.Tables(0).Rows.Count = 0 Then
@@ -47,9 +48,6 @@ Partial Public Class manageCategories
                 End If
                 SqlCon.Close()
             End If
-            ' Load runs before the control events of a postback, so any message those handlers set
-            ' is shown after this clearing.
-            lblMessage.Text = ""
         Catch ex As Exception
             ' The ID returned by the log is shown to the user so the stored error can be found.
             Dim errID As Integer = ErrLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:manageCategories.aspx:Page_Load", "VELVIRA User")
@@ -58,20 +56,19 @@ Partial Public Class manageCategories
     End Sub
 
     Protected Sub DgCategories_PageIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewPageEventArgs) Handles DgCategories.PageIndexChanging
+        Dim SqlCon As SqlClient.SqlConnection = Nothing
         Try
             ' The grid is bound by hand, so the new page index must be set and the data bound
             ' again. Without that, the grid shows nothing after paging.
             DgCategories.PageIndex = e.NewPageIndex
             ' Re-Write the code for fill Datagrid with Records
             Dim ConString As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
-            Dim SqlCon As New SqlClient.SqlConnection(ConString)
-            ' Fill leaves a connection open if it was already open, so the Close at the end is
+            SqlCon = New SqlClient.SqlConnection(ConString)
+            ' Fill leaves a connection open if it was already open, so the Close in Finally is
             ' what releases it.
             SqlCon.Open()
-            ' The language ID is taken from the list position, not read from the Language table.
-            ' For example, the third entry (index 2) gives Language_ID 3. The list order and the
-            ' IDs must therefore line up.
-            Dim languageIndex As Integer = cmbLanguages.SelectedIndex + 1
+            ' The language ID is the value of the selected list item.
+            Dim languageIndex As Integer = CInt(cmbLanguages.SelectedValue)
             Dim SqlString As String = "Select * from VELVIRA_Categories where Language_ID = @LanguageID"
             Dim oda As New SqlClient.SqlDataAdapter(SqlString, SqlCon)
             oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageIndex)
@@ -88,6 +85,8 @@ Partial Public Class manageCategories
         Catch ex As Exception
             Dim errID As Integer = ErrLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:manageCategories.aspx:DgCategories_PageIndexChanging", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & errID.ToString
+        Finally
+            If SqlCon IsNot Nothing Then SqlCon.Close()
         End Try
     End Sub
 
@@ -112,16 +111,17 @@ Partial Public Class manageCategories
     ''' row.
     ''' </summary>
     Protected Sub DgCategories_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DgCategories.SelectedIndexChanged
+        Dim SqlCon As SqlClient.SqlConnection = Nothing
         Try
             Dim ConString As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
-            Dim SqlCon As New SqlClient.SqlConnection(ConString)
+            SqlCon = New SqlClient.SqlConnection(ConString)
             Dim cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand("Delete From VELVIRA_Categories Where CategoryID = @CategoryID", SqlCon)
             cmd.Parameters.AddWithValue("@CategoryID", DgCategories.SelectedDataKey.Value.ToString())
             ' A command needs an open connection, unlike Fill. The same open connection is used
             ' again for the refill.
             SqlCon.Open()
             cmd.ExecuteNonQuery()
-            Dim languageIndex As Integer = cmbLanguages.SelectedIndex + 1
+            Dim languageIndex As Integer = CInt(cmbLanguages.SelectedValue)
             Dim SqlString As String = "Select * from VELVIRA_Categories where Language_ID = @LanguageID"
             Dim oda As New SqlClient.SqlDataAdapter(SqlString, SqlCon)
             oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageIndex)
@@ -138,15 +138,17 @@ Partial Public Class manageCategories
         Catch ex As Exception
             Dim errID As Integer = ErrLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:manageCategories.aspx:DgCategories_SelectedIndexChanged", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & errID.ToString
+        Finally
+            If SqlCon IsNot Nothing Then SqlCon.Close()
         End Try
     End Sub
 
     Protected Sub btnAddCategory_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddCategory.Click
         Try
-            Dim languageID As Integer = cmbLanguages.SelectedIndex + 1
-            ' The new page gets the language ID as a number derived from the list position. For
-            ' example, index 0 gives languageID=1.
-            Response.Redirect("addCategory.aspx?languageID=" & languageID)
+            Dim languageID As Integer = CInt(cmbLanguages.SelectedValue)
+            ' The new page gets the ID of the selected language. False: ending the response here
+            ' would raise ThreadAbortException into the Catch below.
+            Response.Redirect("addCategory.aspx?languageID=" & languageID, False)
         Catch ex As Exception
             Dim errID As Integer = ErrLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:manageCategories.aspx:btnAddCategory_Click", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & errID.ToString
@@ -158,7 +160,7 @@ Partial Public Class manageCategories
             Dim ConString As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
             Dim SqlCon As New SqlClient.SqlConnection(ConString)
             Dim Sq As String
-            Dim languageIndex As Integer = cmbLanguages.SelectedIndex + 1
+            Dim languageIndex As Integer = CInt(cmbLanguages.SelectedValue)
             ' The chosen language ID is kept in session state under "LanguageID".
             Session.Add("LanguageID", languageIndex)
             Sq = "SELECT dbo.VELVIRA_Categories.* FROM dbo.Language INNER JOIN dbo.VELVIRA_Categories ON dbo.Language.ID = dbo.VELVIRA_Categories.Language_ID where ID = @LanguageID "

@@ -82,13 +82,13 @@ Public Class Admin_VELVIRA_ContactUsHistory
     ''' Selecting a row deletes that entry.
     ''' </summary>
     Protected Sub DgContactsHistory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DgContactsHistory.SelectedIndexChanged
+        Dim MyConnection As SqlConnection = Nothing
         Try
             Dim MySqlString As String
             Dim MyConnString As String
             Dim SqlDtA As SqlDataAdapter
             Dim SqlCmd As SqlCommand
             Dim DtS As DataSet
-            Dim MyConnection As SqlConnection
 
             MyConnString = ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
             MyConnection = New SqlConnection(MyConnString)
@@ -122,6 +122,8 @@ Public Class Admin_VELVIRA_ContactUsHistory
             errID = errLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:ContactUsHistory.aspx:DgContactsHistory_SelectedIndexChanged", "VELVIRA User")
             lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>" & _
                 "Technical Info No.:" & errID.ToString
+        Finally
+            If MyConnection IsNot Nothing Then MyConnection.Close()
         End Try
     End Sub
 End Class

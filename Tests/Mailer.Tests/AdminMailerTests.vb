@@ -51,8 +51,8 @@ Public Class AdminMailerTests
     <Fact>
     Public Sub NewsHistory_ListsDeletes_AndNewsDetailsShowsOne()
         Dim subject = SiteClient.Unique("News ")
-        SiteClient.Sql("INSERT INTO VELVIRA_NewsHistory (NewsFrom, NewsTo, NewsSubject, NewsBody, NewsAttach) VALUES ('desk@site.example', 'all@list.example', @Value, '<p>Spring offers</p>', '')", subject)
-        SiteClient.Sql("INSERT INTO VELVIRA_NewsHistory (NewsFrom, NewsTo, NewsSubject, NewsBody, NewsAttach) VALUES ('desk@site.example', 'all@list.example', @Value, '', 'prices.pdf')", subject & " files")
+        SiteClient.Sql("INSERT INTO VELVIRA_NewsHistory (NewsFrom, NewsTo, NewsSubject, NewsBody, NewsAttach) VALUES ('desk@site.example', 'all@list.example', @Value, '<p>Spring offers</p>', NULL)", subject)
+        SiteClient.Sql("INSERT INTO VELVIRA_NewsHistory (NewsFrom, NewsTo, NewsSubject, NewsBody, NewsAttach) VALUES ('desk@site.example', 'all@list.example', @Value, NULL, 'prices.pdf')", subject & " files")
         Dim plain = Id("SELECT NewsID FROM VELVIRA_NewsHistory WHERE NewsSubject = @Value", subject)
         Dim withFiles = Id("SELECT NewsID FROM VELVIRA_NewsHistory WHERE NewsSubject = @Value", subject & " files")
 
@@ -78,6 +78,12 @@ Public Class AdminMailerTests
             SiteClient.Sql("INSERT INTO VELVIRA_Categories (CategoryName, Language_ID, Active) VALUES (@Value, 1, 'Yes')", name & "-" & i)
         Next
         SiteClient.Sql("INSERT INTO VELVIRA_Categories (CategoryName, Language_ID, Active) VALUES (@Value, 2, 'Yes')", name & "-ar")
+        ' A language listed after a deleted one: its ID is not its place in the list.
+        SiteClient.Sql("INSERT INTO Language (Name) VALUES (@Value)", name & "-gone")
+        SiteClient.Sql("INSERT INTO Language (Name) VALUES (@Value)", name)
+        SiteClient.Sql("DELETE FROM Language WHERE Name = @Value", name & "-gone")
+        Dim lang = Id("SELECT ID FROM Language WHERE Name = @Value", name)
+        SiteClient.Sql("INSERT INTO VELVIRA_Categories (CategoryName, Language_ID, Active) VALUES (@Value, " & lang & ", 'Yes')", name & "-x")
         Dim last = Id("SELECT CategoryID FROM VELVIRA_Categories WHERE CategoryName = @Value", name & "-6")
 
         Dim site = New SiteClient().Get(Pages & "manageCategories.aspx")
@@ -86,13 +92,16 @@ Public Class AdminMailerTests
         site.Post(RowButton(site, "<td>" & last & "</td>", "Button1"), "Delete")
         Assert.Equal(0, CInt(SiteClient.Sql("SELECT COUNT(*) FROM VELVIRA_Categories WHERE CategoryName = @Value", name & "-6")))
 
-        site.Post("__EVENTTARGET", site.Name("cmbLanguages"), "cmbLanguages", "Ar")
+        site.Post("__EVENTTARGET", site.Name("cmbLanguages"), "cmbLanguages", "2")
         Assert.Contains(name & "-ar", site.Text)
         Assert.DoesNotContain(name & "-1", site.Text)
-        Assert.EndsWith("/Admin/VELVIRA/addCategory.aspx?languageID=2", site.Post("btnAddCategory", "Add").Url.ToString())
+        site.Post("__EVENTTARGET", site.Name("cmbLanguages"), "cmbLanguages", lang)
+        Assert.Contains(name & "-x", site.Text)
+        Assert.EndsWith("/Admin/VELVIRA/addCategory.aspx?languageID=" & lang, site.Post("btnAddCategory", "Add").Url.ToString())
         site.Post("CategoryName", name & "-new", "Active", "No", "btnInsert", "Add")
-        Assert.Equal(1, CInt(SiteClient.Sql("SELECT COUNT(*) FROM VELVIRA_Categories WHERE CategoryName = @Value AND Language_ID = 2 AND Active = 'No'", name & "-new")))
+        Assert.Equal(1, CInt(SiteClient.Sql("SELECT COUNT(*) FROM VELVIRA_Categories WHERE CategoryName = @Value AND Language_ID = " & lang & " AND Active = 'No'", name & "-new")))
         SiteClient.Sql("DELETE FROM VELVIRA_Categories WHERE CategoryName LIKE @Value", name & "-%")
+        SiteClient.Sql("DELETE FROM Language WHERE Name = @Value", name)
     End Sub
 
     <Fact>
