@@ -44,7 +44,7 @@ up() {
   grep -q "sqlhost.example" /etc/hosts || echo "127.0.0.1 sqlhost.example" >> /etc/hosts
 
   dotnet stubs/TdsServer/bin/Debug/net10.0/TdsServer.dll --port 1433 --db "$RUN/db.sqlite" \
-    --schema 005_BEService/Database/schema.sql --seed 005_BEService/Database/seed.sql > "$RUN/tds.log" 2>&1 &
+    --schema BEService/Database/schema.sql --seed BEService/Database/seed.sql > "$RUN/tds.log" 2>&1 &
   echo $! >> "$RUN/pids"
   /usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox "$RUN/mail" > "$RUN/smtp.log" 2>&1 &
   echo $! >> "$RUN/pids"
