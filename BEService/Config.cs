@@ -22,8 +22,7 @@ namespace BEService
             try
             {
                 ConfigurationTableAdapter table = new ConfigurationTableAdapter();
-                DS_Config.ConfigurationDataTable dt = table.GetAllConfigurations();
-                return dt;
+                return table.GetAllConfigurations();
             }
             catch (SqlException ex)
             {
@@ -40,8 +39,7 @@ namespace BEService
                 ConfigurationTableAdapter table = new ConfigurationTableAdapter();
                 // The name is looked up within one language, so the same name can hold a different
                 // value for each langid.
-                string val = Convert.ToString(table.FillConfigByKey(name, langid));
-                return val;
+                return Convert.ToString(table.FillConfigByKey(name, langid));
             }
             catch (SqlException ex)
             {
@@ -55,8 +53,7 @@ namespace BEService
             try
             {
                 ConfigurationTableAdapter table = new ConfigurationTableAdapter();
-                DS_Config.ConfigurationDataTable dt = table.GetConfigByID(id);
-                return dt;
+                return table.GetConfigByID(id);
             }
             catch (SqlException ex)
             {
@@ -72,8 +69,7 @@ namespace BEService
                 ConfigurationTableAdapter table = new ConfigurationTableAdapter();
                 // The adapter returns the number of rows written. Convert.ToBoolean maps 0 to
                 // false and any nonzero count, such as 1, to true.
-                bool val = Convert.ToBoolean(table.Insert(name, value, langid));
-                return val;
+                return Convert.ToBoolean(table.Insert(name, value, langid));
             }
             catch (SqlException ex)
             {
@@ -90,8 +86,7 @@ namespace BEService
                 // id is passed twice: once as the row's new ID and once as the original ID that
                 // selects the row. This keeps the key unchanged. Any nonzero row count becomes
                 // true.
-                Object val = Convert.ToBoolean(table.Update(name, value, id, id));
-                return Convert.ToBoolean(val);
+                return Convert.ToBoolean(table.Update(name, value, id, id));
             }
             catch (SqlException ex)
             {
@@ -107,8 +102,7 @@ namespace BEService
                 ConfigurationTableAdapter table = new ConfigurationTableAdapter();
                 // Returns false when no row has this id, because 0 rows affected converts to
                 // false.
-                bool val = Convert.ToBoolean(table.Delete(id));
-                return val;
+                return Convert.ToBoolean(table.Delete(id));
             }
             catch (SqlException ex)
             {

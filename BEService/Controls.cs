@@ -19,8 +19,8 @@ namespace BEService.DAL
         {
             try
             {
-                ControlsTableAdapter B = new ControlsTableAdapter();
-                return B.GetAll();
+                ControlsTableAdapter adapter = new ControlsTableAdapter();
+                return adapter.GetAll();
             }
             catch (SqlException ex)
             {

@@ -267,9 +267,7 @@ namespace BEService
             try
             {
                 Page1TableAdapter table = new Page1TableAdapter();
-                DS_Menu.Page1DataTable dt = new DS_Menu.Page1DataTable();
-                dt = table.GetData();
-                return dt;
+                return table.GetData();
             }
             catch (SqlException ex)
             {
@@ -282,9 +280,7 @@ namespace BEService
             try
             {
                 LanguageTableAdapter table = new LanguageTableAdapter();
-                DS_Menu.LanguageDataTable dt = new DS_Menu.LanguageDataTable();
-                dt = table.GetData();
-                return dt;
+                return table.GetData();
             }
             catch (SqlException ex)
             {
@@ -315,9 +311,7 @@ namespace BEService
             try
             {
                 StyleTableAdapter table = new StyleTableAdapter();
-                DS_Menu.StyleDataTable dt = new DS_Menu.StyleDataTable();
-                dt = table.GetData();
-                return dt;
+                return table.GetData();
             }
             catch (SqlException ex)
             {

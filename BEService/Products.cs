@@ -164,7 +164,7 @@ namespace BEService
 			try
 			{
 				ProductIamgesTableAdapter TableAdapter = new ProductIamgesTableAdapter();
-				return TableAdapter.GetDataByProductID((int)ProductID);
+				return TableAdapter.GetDataByProductID(ProductID);
 			}
 			catch (SqlException ex)
 			{
@@ -219,7 +219,7 @@ namespace BEService
 				ProductIamgesTableAdapter TableAdapter = new ProductIamgesTableAdapter();
 				// Each call adds one image row for the product, so a product with several images
 				// needs one call per image.
-				return TableAdapter.Insert((int)ProductID, imagepath);
+				return TableAdapter.Insert(ProductID, imagepath);
 			}
 			catch (SqlException ex)
 			{
@@ -241,7 +241,7 @@ namespace BEService
 			{
 				ProductIamgesTableAdapter TableAdapter = new ProductIamgesTableAdapter();
 				// The image ID goes last, after the new values, as the key of the row to change.
-				return TableAdapter.Update((int)ProductID, imagepath, ID);
+				return TableAdapter.Update(ProductID, imagepath, ID);
 			}
 			catch (SqlException ex)
 			{
@@ -283,9 +283,7 @@ namespace BEService
 			try
 			{
 				ProductsTableAdapter TableAdapter = new ProductsTableAdapter();
-				// The adapter result is cast to ProductsDataTable. An InvalidCastException here
-				// would not be caught by the SqlException handler.
-				return (DAL.DS_Products.ProductsDataTable)TableAdapter.GetAllProducts(langid);
+				return TableAdapter.GetAllProducts(langid);
 			}
 			catch (SqlException ex)
 			{
@@ -306,7 +304,7 @@ namespace BEService
 				ProductsTableAdapter TableAdapter = new ProductsTableAdapter();
 				// Unlike SelectAllProducts, this takes no language, so the rows are not filtered
 				// by language here.
-				return (DAL.DS_Products.ProductsDataTable)TableAdapter.GetDataByTopProducts();
+				return TableAdapter.GetDataByTopProducts();
 			}
 			catch (SqlException ex)
 			{
@@ -325,7 +323,7 @@ namespace BEService
 			try
 			{
 				ProductsTableAdapter TableAdapter = new ProductsTableAdapter();
-				return (DAL.DS_Products.ProductsDataTable)TableAdapter.GetProductByID(id);
+				return TableAdapter.GetProductByID(id);
 			}
 			catch (SqlException ex)
 			{
@@ -344,7 +342,7 @@ namespace BEService
 			try
 			{
 				ProductsTableAdapter TableAdapter = new ProductsTableAdapter();
-				return (DAL.DS_Products.ProductsDataTable)TableAdapter.GetProductByCatID(catid);
+				return TableAdapter.GetProductByCatID(catid);
 			}
 			catch (SqlException ex)
 			{
@@ -448,7 +446,7 @@ namespace BEService
 				PackageProductViewTableAdapter TableAdapter = new PackageProductViewTableAdapter();
 				// Packages are read through PackageProductViewTableAdapter, while inserts, updates
 				// and deletes go through PackagesTableAdapter.
-				return (DAL.DS_Products.PackageProductViewDataTable)TableAdapter.GetAllPackages();
+				return TableAdapter.GetAllPackages();
 			}
 			catch (SqlException ex)
 			{
@@ -476,7 +474,7 @@ namespace BEService
 			try
 			{
 				PackageProductViewTableAdapter TableAdapter = new PackageProductViewTableAdapter();
-				return (DAL.DS_Products.PackageProductViewDataTable)TableAdapter.GetPackagesByID(id);
+				return TableAdapter.GetPackagesByID(id);
 			}
 			catch (SqlException ex)
 			{

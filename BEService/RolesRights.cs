@@ -19,8 +19,8 @@ namespace BEService
         {
             try
             {
-                RoleRightsTableAdapter B = new RoleRightsTableAdapter();
-                return B.GetByRoleID(RoleID);
+                RoleRightsTableAdapter adapter = new RoleRightsTableAdapter();
+                return adapter.GetByRoleID(RoleID);
             }
             catch (SqlException ex)
             {

@@ -13,8 +13,8 @@ namespace BEService
         {
             try
             {
-                UserRightsTableAdapter B = new UserRightsTableAdapter();
-                BEService.DAL.DS_UserRight.UserRightsDataTable Dt = B.GetValidateUser(UserID, ControlID);
+                UserRightsTableAdapter adapter = new UserRightsTableAdapter();
+                BEService.DAL.DS_UserRight.UserRightsDataTable Dt = adapter.GetValidateUser(UserID, ControlID);
                 if (Dt.Rows.Count > 0)
                 {
                     return true;

@@ -14,8 +14,8 @@ namespace BEService
         {
             try
             {
-                UserRightsTableAdapter B = new UserRightsTableAdapter();
-                return B.GetUserRight();
+                UserRightsTableAdapter adapter = new UserRightsTableAdapter();
+                return adapter.GetUserRight();
 
             }
             catch (SqlException ex)
@@ -36,8 +36,8 @@ namespace BEService
         {
             try
             {
-                SelectAllUsersRightByRolesTableAdapter B = new SelectAllUsersRightByRolesTableAdapter();
-                return B.GetUsersRightsByRoles(UserID);
+                SelectAllUsersRightByRolesTableAdapter adapter = new SelectAllUsersRightByRolesTableAdapter();
+                return adapter.GetUsersRightsByRoles(UserID);
 
             }
             catch (SqlException ex)
@@ -79,8 +79,8 @@ namespace BEService
         {
             try
             {
-                UserRightsAndControlsNameTableAdapter B = new UserRightsAndControlsNameTableAdapter();
-                return B.GetRightsControlsNameByUserID(ID);
+                UserRightsAndControlsNameTableAdapter adapter = new UserRightsAndControlsNameTableAdapter();
+                return adapter.GetRightsControlsNameByUserID(ID);
 
             }
             catch (SqlException ex)
@@ -95,8 +95,8 @@ namespace BEService
         {
             try
             {
-                UserRightsTableAdapter B = new UserRightsTableAdapter();
-                return B.GetByUserID(ID);
+                UserRightsTableAdapter adapter = new UserRightsTableAdapter();
+                return adapter.GetByUserID(ID);
 
             }
             catch (SqlException ex)
@@ -112,8 +112,8 @@ namespace BEService
         {
             try
             {
-                UserRightsTableAdapter B = new UserRightsTableAdapter();
-                if (B.Insert(UserID, ControlID) > 0)
+                UserRightsTableAdapter adapter = new UserRightsTableAdapter();
+                if (adapter.Insert(UserID, ControlID) > 0)
                 {
                     return true;
                 }
@@ -134,8 +134,8 @@ namespace BEService
         {
             try
             {
-                UserRightsTableAdapter B = new UserRightsTableAdapter();
-                return B.GetByControlID(ID);
+                UserRightsTableAdapter adapter = new UserRightsTableAdapter();
+                return adapter.GetByControlID(ID);
 
             }
             catch (SqlException ex)
@@ -150,8 +150,8 @@ namespace BEService
         {
             try
             {
-                UserRightsTableAdapter B = new UserRightsTableAdapter();
-                return B.GetRightsByUserID(ID);
+                UserRightsTableAdapter adapter = new UserRightsTableAdapter();
+                return adapter.GetRightsByUserID(ID);
 
             }
             catch (SqlException ex)

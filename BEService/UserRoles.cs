@@ -20,8 +20,8 @@ namespace BEService
         {
             try
             {
-                UserRolesNameTableAdapter B = new UserRolesNameTableAdapter();
-                return B.GetByUserID(UserID);
+                UserRolesNameTableAdapter adapter = new UserRolesNameTableAdapter();
+                return adapter.GetByUserID(UserID);
             }
             catch (SqlException ex)
             {
@@ -36,8 +36,8 @@ namespace BEService
         {
             try
             {
-                UserRolesTableAdapter B = new UserRolesTableAdapter();
-                B.DeleteByUserID(UserID);
+                UserRolesTableAdapter adapter = new UserRolesTableAdapter();
+                adapter.DeleteByUserID(UserID);
                 return true;
             }
             catch (SqlException ex)
@@ -51,8 +51,8 @@ namespace BEService
         {
             try
             {
-                UserRolesTableAdapter B = new UserRolesTableAdapter();
-                if (B.Insert(RoleID, UserID) > 0)
+                UserRolesTableAdapter adapter = new UserRolesTableAdapter();
+                if (adapter.Insert(RoleID, UserID) > 0)
                 {
                     return true;
                 }
@@ -71,8 +71,8 @@ namespace BEService
         {
             try
             {
-                UserRolesTableAdapter B = new UserRolesTableAdapter();
-                if (B.DeleteByUserIDAndRoleID(RoleID, UserID) > 0)
+                UserRolesTableAdapter adapter = new UserRolesTableAdapter();
+                if (adapter.DeleteByUserIDAndRoleID(RoleID, UserID) > 0)
                 {
                     return true;
                 }

@@ -17,10 +17,10 @@ namespace BEService
             try
             {
                 bool Flag = false;
-                BEService.UserRights Rg = new UserRights();
-                BEService.Users_cls mb = new Users_cls();
-                BEService.UserRoles UR = new UserRoles();
-                if (Rg.DeleteByUserRight(UserID) && UR.DeleteUserRolesByUserID(UserID) && (mb.Delete(UserID)))
+                BEService.UserRights userRights = new UserRights();
+                BEService.Users_cls users = new Users_cls();
+                BEService.UserRoles userRoles = new UserRoles();
+                if (userRights.DeleteByUserRight(UserID) && userRoles.DeleteUserRolesByUserID(UserID) && (users.Delete(UserID)))
                 {
                     Flag = true;
                 }

@@ -20,8 +20,8 @@ namespace BEService
         {
             try
             {
-                UsersTableAdapter B = new UsersTableAdapter();
-                return B.GetAllUsers();
+                UsersTableAdapter adapter = new UsersTableAdapter();
+                return adapter.GetAllUsers();
             }
             catch (SqlException ex)
             {
@@ -34,8 +34,8 @@ namespace BEService
         {
             try
             {
-                UsersTableAdapter B = new UsersTableAdapter();
-                return B.GetByID(ID);
+                UsersTableAdapter adapter = new UsersTableAdapter();
+                return adapter.GetByID(ID);
             }
             catch (SqlException ex)
             {
@@ -49,8 +49,8 @@ namespace BEService
         {
             try
             {
-                UsersTableAdapter B = new UsersTableAdapter();
-                return B.GetLoginID(UserName, TalneTix.DataProtection.Encrypt(Password));
+                UsersTableAdapter adapter = new UsersTableAdapter();
+                return adapter.GetLoginID(UserName, TalneTix.DataProtection.Encrypt(Password));
             }
             catch (SqlException ex)
             {
@@ -63,8 +63,8 @@ namespace BEService
         {
             try
             {
-                UsersTableAdapter B = new UsersTableAdapter();
-                if (B.Insert(UserName, TalneTix.DataProtection.Encrypt(Password), Email) > 0)
+                UsersTableAdapter adapter = new UsersTableAdapter();
+                if (adapter.Insert(UserName, TalneTix.DataProtection.Encrypt(Password), Email) > 0)
                 {
                     return true;
                 }
@@ -81,8 +81,8 @@ namespace BEService
         {
             try
             {
-                UsersTableAdapter B = new UsersTableAdapter();
-                if (B.Update(UserName, TalneTix.DataProtection.Encrypt(Password), Email, ID) > 0)
+                UsersTableAdapter adapter = new UsersTableAdapter();
+                if (adapter.Update(UserName, TalneTix.DataProtection.Encrypt(Password), Email, ID) > 0)
                 {
                     return true;
                 }
@@ -100,8 +100,8 @@ namespace BEService
         {
             try
             {
-                UsersTableAdapter B = new UsersTableAdapter();
-                if (B.Delete(ID) > 0)
+                UsersTableAdapter adapter = new UsersTableAdapter();
+                if (adapter.Delete(ID) > 0)
                 {
                     return true;
                 }
