@@ -41,11 +41,11 @@ public class MP : System.Web.UI.MasterPage
             lbl_UserName.Text = "Welcome " + Session["UserName"].ToString();
         }
 
-        string CFG = QueryStringMngr.GetValue(this.Page, "BE");
+        string userID = QueryStringMngr.GetValue(this.Page, "BE");
 
         // The three links get their addresses only when the "BE" setting is present. Otherwise
         // they keep whatever the markup gives them.
-        if (!String.IsNullOrEmpty(CFG))
+        if (!String.IsNullOrEmpty(userID))
         {
             string CFG_EXT = QueryStringMngr.Add(Page, true);
 

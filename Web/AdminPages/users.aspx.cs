@@ -176,7 +176,7 @@ public partial class Users : System.Web.UI.Page
         {
 
             BEService.UserRoles userRole = new BEService.UserRoles();
-            DS_UserRoles.UserRolesNameDataTable dt_UserRolesName = userRole.GetAllUsersByRoleID(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+            DS_UserRoles.UserRolesNameDataTable dt_UserRolesName = userRole.GetAllUsersByRoleID(int.Parse(TreeView1.SelectedNode.Value));
 
             this.LB_Groups.DataSource = dt_UserRolesName;
             this.LB_Groups.DataMember = dt_UserRolesName.TableName;
@@ -197,29 +197,29 @@ public partial class Users : System.Web.UI.Page
         try
         {
             BEService.UserRights userRight = new BEService.UserRights();
-            DS_UserRight.UserRightsAndControlsNameDataTable dt_UserRightsAndControlsName = userRight.GetRightsControlNameByUserID(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+            DS_UserRight.UserRightsAndControlsNameDataTable dt_UserRightsAndControlsName = userRight.GetRightsControlNameByUserID(int.Parse(TreeView1.SelectedNode.Value));
             BEService.UserRights userRight2 = new BEService.UserRights();
-            DS_UserRight.SelectAllUsersRightByRolesDataTable dt_UsersRightsByRoles = userRight2.GetUsersRightsByRoles(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+            DS_UserRight.SelectAllUsersRightByRolesDataTable dt_UsersRightsByRoles = userRight2.GetUsersRightsByRoles(int.Parse(TreeView1.SelectedNode.Value));
 
             Controls cont = new Controls();
-            DS_Controls.ControlsDataTable dt_Controlls = cont.GetAll();
-            this.cbl_UserRights.DataSource = dt_Controlls;
-            this.cbl_UserRights.DataMember = dt_Controlls.TableName;
-            this.cbl_UserRights.DataTextField = dt_Controlls.Columns["Name"].ToString();
-            this.cbl_UserRights.DataValueField = dt_Controlls.Columns["ID"].ToString();
+            DS_Controls.ControlsDataTable dt_Controls = cont.GetAll();
+            this.cbl_UserRights.DataSource = dt_Controls;
+            this.cbl_UserRights.DataMember = dt_Controls.TableName;
+            this.cbl_UserRights.DataTextField = dt_Controls.Columns["Name"].ToString();
+            this.cbl_UserRights.DataValueField = dt_Controls.Columns["ID"].ToString();
             this.cbl_UserRights.DataBind();
             for (int i = 0; i < cbl_UserRights.Items.Count; i++)
             {
                 for (int j = 0; j < dt_UserRightsAndControlsName.Rows.Count; j++)
                 {
-                    if (cbl_UserRights.Items[i].Value.ToString() == dt_UserRightsAndControlsName.Rows[j]["ControlID"].ToString())
+                    if (cbl_UserRights.Items[i].Value == dt_UserRightsAndControlsName.Rows[j]["ControlID"].ToString())
                     {
                         cbl_UserRights.Items[i].Selected = true;
                     }
                 }
                 for (int j = 0; j < dt_UsersRightsByRoles.Rows.Count; j++)
                 {
-                    if (cbl_UserRights.Items[i].Value.ToString() == dt_UsersRightsByRoles.Rows[j]["ControlID"].ToString())
+                    if (cbl_UserRights.Items[i].Value == dt_UsersRightsByRoles.Rows[j]["ControlID"].ToString())
                     {
                         cbl_UserRights.Items[i].Selected = true;
                     }
@@ -258,7 +258,7 @@ public partial class Users : System.Web.UI.Page
         try
         {
             BEService.UserRoles userRoles = new BEService.UserRoles();
-            DS_UserRoles.UserRolesNameDataTable dt_UserRolesName = userRoles.GetAllUsersByRoleID(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+            DS_UserRoles.UserRolesNameDataTable dt_UserRolesName = userRoles.GetAllUsersByRoleID(int.Parse(TreeView1.SelectedNode.Value));
             BEService.Roles rol = new BEService.Roles();
             DS_Roles.RolesDataTable dt_Roles = rol.GetAllRoles();
             this.CBL_Groupes.DataSource = dt_Roles;
@@ -270,7 +270,7 @@ public partial class Users : System.Web.UI.Page
             {
                 for (int j = 0; j < dt_UserRolesName.Rows.Count; j++)
                 {
-                    if (this.CBL_Groupes.Items[i].Value.ToString() == dt_UserRolesName.Rows[j]["RoleID"].ToString())
+                    if (this.CBL_Groupes.Items[i].Value == dt_UserRolesName.Rows[j]["RoleID"].ToString())
                     {
                         this.CBL_Groupes.Items[i].Selected = true;
                     }
@@ -298,12 +298,12 @@ public partial class Users : System.Web.UI.Page
             BEService.Users_cls cls_Users = new BEService.Users_cls();
             if (this.TreeView1.SelectedNode != null)
             {
-                DS_Users.UsersDataTable dt_Users = cls_Users.GetAllUsersByID(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+                DS_Users.UsersDataTable dt_Users = cls_Users.GetAllUsersByID(int.Parse(TreeView1.SelectedNode.Value));
                 if (dt_Users.Rows.Count > 0)
                 {
-                    BEService.Users_cls cls_UsersUpadate = new BEService.Users_cls();
+                    BEService.Users_cls cls_UsersUpdate = new BEService.Users_cls();
 
-                    if (cls_UsersUpadate.Update(this.txt_UserName.Text, DataProtection.Decrypt(dt_Users.Rows[0]["Password"].ToString().ToString()), this.txt_Email.Text, int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                    if (cls_UsersUpdate.Update(this.txt_UserName.Text, DataProtection.Decrypt(dt_Users.Rows[0]["Password"].ToString()), this.txt_Email.Text, int.Parse(TreeView1.SelectedNode.Value)))
                     {
                         if (Session["UserName"].ToString() == dt_Users.Rows[0]["UserName"].ToString())
                         {
@@ -352,11 +352,11 @@ public partial class Users : System.Web.UI.Page
         try
         {
             BEService.Users_cls Cls_User = new BEService.Users_cls();
-            DS_Users.UsersDataTable dt_User = Cls_User.GetAllUsersByID(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+            DS_Users.UsersDataTable dt_User = Cls_User.GetAllUsersByID(int.Parse(TreeView1.SelectedNode.Value));
             BEService.Users_cls cls_Users2 = new BEService.Users_cls();
             if (TalneTix.DataProtection.Decrypt(dt_User.Rows[0]["Password"].ToString()) == this.txt_OldPassword.Text)
             {
-                if (cls_Users2.Update(this.txt_UserName.Text, this.txt_NewPassword.Text, this.txt_Email.Text, int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                if (cls_Users2.Update(this.txt_UserName.Text, this.txt_NewPassword.Text, this.txt_Email.Text, int.Parse(TreeView1.SelectedNode.Value)))
                 {
                   
                     MV_Users.SetActiveView(UserDetails);
@@ -390,11 +390,11 @@ public partial class Users : System.Web.UI.Page
         try
         {
             BEService.UserRoles userRoles = new BEService.UserRoles();
-            BEService.RolesRights rolRigh = new BEService.RolesRights();
-            BEService.UserRights user = new BEService.UserRights();
+            BEService.RolesRights rolesRights = new BEService.RolesRights();
+            BEService.UserRights userRight = new BEService.UserRights();
             // The user's rights are cleared before the first chosen group's, then each group adds its own.
             bool rightsCleared = false;
-            if (userRoles.DeleteUserRolesByUserID(int.Parse(TreeView1.SelectedNode.Value.ToString())))
+            if (userRoles.DeleteUserRolesByUserID(int.Parse(TreeView1.SelectedNode.Value)))
             {
                 for (int i = 0; i < this.CBL_Groupes.Items.Count; i++)
                 {
@@ -403,15 +403,15 @@ public partial class Users : System.Web.UI.Page
                     if (this.CBL_Groupes.Items[i].Selected)
                     {
 
-                        if (userRoles.Insert(int.Parse(this.CBL_Groupes.Items[i].Value.ToString()), int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                        if (userRoles.Insert(int.Parse(this.CBL_Groupes.Items[i].Value), int.Parse(TreeView1.SelectedNode.Value)))
                         {
-                            if (rightsCleared || user.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                            if (rightsCleared || userRight.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value)))
                             {
                                 rightsCleared = true;
-                                DS_RolesRights.RoleRightsDataTable dt_RoleRights = rolRigh.GetRoleRightsByRoleID(int.Parse(this.CBL_Groupes.Items[i].Value.ToString()));
+                                DS_RolesRights.RoleRightsDataTable dt_RoleRights = rolesRights.GetRoleRightsByRoleID(int.Parse(this.CBL_Groupes.Items[i].Value));
                                 for (int j = 0; j < dt_RoleRights.Rows.Count; j++)
                                 {
-                                    user.Insert(int.Parse(TreeView1.SelectedNode.Value.ToString()), int.Parse(dt_RoleRights.Rows[j]["ControlID"].ToString()));
+                                    userRight.Insert(int.Parse(TreeView1.SelectedNode.Value), int.Parse(dt_RoleRights.Rows[j]["ControlID"].ToString()));
                                 }
 
                             }
@@ -419,9 +419,9 @@ public partial class Users : System.Web.UI.Page
                     }
                     else
                     {
-                        if (userRoles.DeleteUserRolesByUserIDAndRoleID(int.Parse(this.CBL_Groupes.Items[i].Value.ToString()), int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                        if (userRoles.DeleteUserRolesByUserIDAndRoleID(int.Parse(this.CBL_Groupes.Items[i].Value), int.Parse(TreeView1.SelectedNode.Value)))
                         {
-                            user.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+                            userRight.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value));
                         }
                     }
                 }
@@ -442,14 +442,13 @@ public partial class Users : System.Web.UI.Page
         {
 
             BEService.UserRights userRight = new BEService.UserRights();
-            DS_UserRight.UserRightsDataTable dt_UserRight = new DS_UserRight.UserRightsDataTable();
-            if (userRight.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value.ToString())))
+            if (userRight.DeleteByUserRight(int.Parse(TreeView1.SelectedNode.Value)))
             {
                 for (int j = 0; j < this.cbl_UserRights.Items.Count; j++)
                 {
                     if (this.cbl_UserRights.Items[j].Selected)
                     {
-                        userRight.Insert(int.Parse(TreeView1.SelectedNode.Value.ToString()), int.Parse(this.cbl_UserRights.Items[j].Value.ToString()));
+                        userRight.Insert(int.Parse(TreeView1.SelectedNode.Value), int.Parse(this.cbl_UserRights.Items[j].Value));
                     }
                 }
                 MV_Users.SetActiveView(UserDetails);
@@ -460,9 +459,9 @@ public partial class Users : System.Web.UI.Page
 
 
         }
-        catch (Exception myexptopn)
+        catch (Exception ex)
         {
-            throw new Exception(myexptopn.Message);
+            throw new Exception(ex.Message);
         }
 
     }
@@ -486,18 +485,18 @@ public partial class Users : System.Web.UI.Page
     {
         try
         {
-            if (this.TreeView1.SelectedNode.Text.ToString().ToUpper() != "ADMIN")
+            if (this.TreeView1.SelectedNode.Text.ToUpper() != "ADMIN")
             {
-                if (Session["UserName"].ToString() != this.TreeView1.SelectedNode.Text.ToString())
+                if (Session["UserName"].ToString() != this.TreeView1.SelectedNode.Text)
                 {
 
                     BEService.Users_cls cls_users = new BEService.Users_cls();
-                    DS_Users.UsersDataTable dt_Users = cls_users.GetAllUsersByID(int.Parse(TreeView1.SelectedNode.Value.ToString()));
+                    DS_Users.UsersDataTable dt_Users = cls_users.GetAllUsersByID(int.Parse(TreeView1.SelectedNode.Value));
                     if (Session["UserName"].ToString() == dt_Users.Rows[0]["UserName"].ToString())
                     {
                         BEService.UsersBLL usersBll = new BEService.UsersBLL();
 
-                        if (usersBll.DeleteUsers(int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                        if (usersBll.DeleteUsers(int.Parse(TreeView1.SelectedNode.Value)))
                         {
                             BEService.Users_cls cls_Users2 = new BEService.Users_cls();
                             DS_Users.UsersDataTable dt_Users2 = cls_Users2.GetAllUsers();
@@ -527,7 +526,7 @@ public partial class Users : System.Web.UI.Page
                     {
                         BEService.UsersBLL usersBll = new BEService.UsersBLL();
 
-                        if (usersBll.DeleteUsers(int.Parse(TreeView1.SelectedNode.Value.ToString())))
+                        if (usersBll.DeleteUsers(int.Parse(TreeView1.SelectedNode.Value)))
                         {
                             BEService.Users_cls cls_Users2 = new BEService.Users_cls();
                             DS_Users.UsersDataTable dt_Users2 = cls_Users2.GetAllUsers();
@@ -554,13 +553,13 @@ public partial class Users : System.Web.UI.Page
                 else
                 {
                     lbl_Error.Text = "Can't delete this user.";
-                    lbl_Error.Visible = true; ;
+                    lbl_Error.Visible = true;
                 }
             }
             else
             {
                 lbl_Error.Text = "Can't delete this user.";
-                lbl_Error.Visible = true; ;
+                lbl_Error.Visible = true;
             }
         }
         catch (Exception)

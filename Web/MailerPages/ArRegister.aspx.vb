@@ -79,7 +79,7 @@ Partial Public Class ArRegister
                 Dim connectionstring As String
                 Dim sSqlCmd As String
                 Dim Email As String
-                Dim ToEmailAddress As MailAddress
+                Dim FromEmailAddress As MailAddress
                 Dim Da As SqlDataAdapter
                 Dim ds As DataSet
                 Dim message As String
@@ -124,8 +124,8 @@ Partial Public Class ArRegister
                     ' The visitor's address is the sender and the ArThanks RespondFrom address is
                     ' the recipient. An invalid address throws FormatException here, after the
                     ' data is already stored.
-                    ToEmailAddress = New MailAddress(Email)
-                    mailMsg.From = ToEmailAddress
+                    FromEmailAddress = New MailAddress(Email)
+                    mailMsg.From = FromEmailAddress
                     mailMsg.To.Add(ds.Tables(0).Rows(0).Item("RespondFrom").ToString)
                     mailMsg.Subject = "Contact Details"
                     ' Every field is HTML-encoded because the body is sent as HTML.
@@ -153,8 +153,8 @@ Partial Public Class ArRegister
                         smtp.Port = 25
                         mailMsg = New MailMessage
                         Email = txtEmail.Text
-                        ToEmailAddress = New MailAddress(Email)
-                        mailMsg.From = ToEmailAddress
+                        FromEmailAddress = New MailAddress(Email)
+                        mailMsg.From = FromEmailAddress
                         mailMsg.To.Add(ds.Tables(0).Rows(0).Item("RespondFrom").ToString)
                         mailMsg.Subject = "Contact Details"
                         message = "Dear Admin,<br>You have received a new message from " + Server.HtmlEncode(txtEmail.Text) + ", here is the message details:<br>First Name: " + Server.HtmlEncode(txtTitle.Text.Trim) + Server.HtmlEncode(txtFirstName.Text.Trim) + "<br>Company: " + Server.HtmlEncode(txtCompany.Text.Trim) + "<br>Telephone: " + Server.HtmlEncode(txtTelephone.Text.Trim) + "<br>Email: " + Server.HtmlEncode(txtEmail.Text.Trim) + "<br>Comment: " + Server.HtmlEncode(txtComment.Text.Trim) + "<br>Last Name: " + Server.HtmlEncode(txtLastName.Text) + "<br>Address 1: " + Server.HtmlEncode(txtAddress1.Text) + "<br>Address 2: " + Server.HtmlEncode(txtAddress2.Text) + "<br>City: " + Server.HtmlEncode(txtCity.Text) + "<br>State: " + Server.HtmlEncode(txtState.Text) + "<br>Postal: " + Server.HtmlEncode(txtPostal.Text) + "<br>Fax: " + Server.HtmlEncode(txtFax.Text) + "<br>IP Address: " + Server.HtmlEncode(sIPAddress) + "<br>Country: " + Server.HtmlEncode(ddlCountries.SelectedValue)
@@ -257,22 +257,22 @@ Partial Public Class ArRegister
 
                         mailMsg2.To.Add(txtEmail.Text)
                         mailMsg2.Subject = ds2.Tables(0).Rows(0).Item("RespondSubject").ToString
-                        Dim TT, FN As String
+                        Dim IncludeTitle, IncludeFirstName As String
                         Dim Body As String = ""
 
-                        Dim strName As String = ds2.Tables(0).Rows(0).Item("RespondPersonalize").ToString
-                        TT = ds2.Tables(0).Rows(0).Item("Title").ToString
-                        FN = ds2.Tables(0).Rows(0).Item("FirstName").ToString
+                        Dim PersonalizeCont As String = ds2.Tables(0).Rows(0).Item("RespondPersonalize").ToString
+                        IncludeTitle = ds2.Tables(0).Rows(0).Item("Title").ToString
+                        IncludeFirstName = ds2.Tables(0).Rows(0).Item("FirstName").ToString
                         ' Flags match only the exact text "Yes". For example, Greeting "Hello"
                         ' with Title "Yes" and FirstName "No" gives "Hello Mr" with no comma. The
                         ' comma follows only the first name.
-                        If strName = "Yes" Then
+                        If PersonalizeCont = "Yes" Then
                             Dim bdyText As String
                             bdyText = ds2.Tables(0).Rows(0).Item("Greeting").ToString
-                            If TT = "Yes" Then
+                            If IncludeTitle = "Yes" Then
                                 bdyText = bdyText + " " + Server.HtmlEncode(txtTitle.Text.Trim)
                             End If
-                            If FN = "Yes" Then
+                            If IncludeFirstName = "Yes" Then
                                 bdyText = bdyText + " " + Server.HtmlEncode(txtFirstName.Text) + ","
                             End If
                             Body = bdyText
@@ -297,7 +297,7 @@ Partial Public Class ArRegister
                             ' Entries are comma-separated file paths and are not trimmed, so a
                             ' space after a comma stays part of the next path. Each path must
                             ' point to a readable file, or the Attachment constructor throws.
-                            Dim attachFile() As String = CheckAttachment.Split(CChar(","))
+                            Dim attachFile() As String = CheckAttachment.Split(","c)
                             Dim j As Integer
                             For j = 0 To attachFile.Length - 1
                                 Dim file As Attachment

@@ -15,8 +15,8 @@ Public Class Details
 
     Protected Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
         Try
-            Dim ID As Integer = CType(Request.Params("ContactId"), Integer)
-            VELVIRAObject.UpdateContactByContactID(txtTitle.Text, txtFirstName.Text, txtCompany.Text, txtTelephone.Text, ID, txtLastName.Text, txtAddress1.Text, txtAddress2.Text, txtCity.Text, txtState.Text, txtPostal.Text, txtFax.Text, ddlCountries.SelectedValue, txtEmail.Text)
+            Dim ContactID As Integer = CType(Request.Params("ContactId"), Integer)
+            VELVIRAObject.UpdateContactByContactID(txtTitle.Text, txtFirstName.Text, txtCompany.Text, txtTelephone.Text, ContactID, txtLastName.Text, txtAddress1.Text, txtAddress2.Text, txtCity.Text, txtState.Text, txtPostal.Text, txtFax.Text, ddlCountries.SelectedValue, txtEmail.Text)
             lblMessage.Text = "Contact Information has been Updated"
         Catch ex As Exception
             Dim RefNum As Integer = WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:ContactDetails.aspx:btnUpdate_Click", "VELVIRA User")
@@ -33,14 +33,14 @@ Public Class Details
                 sIPAddress = Request.ServerVariables("REMOTE_ADDR")
             End If
             If Not IsPostBack Then
-                Dim ID As Integer = CType(Request.Params("ContactId"), Integer)
-                Session.Add("ContactId", ID)
+                Dim ContactID As Integer = CType(Request.Params("ContactId"), Integer)
+                Session.Add("ContactId", ContactID)
 
                 Dim myConnection As SqlConnection
                 Dim strConnString As String = ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
                 myConnection = New SqlConnection(strConnString)
                 Dim strSQL As String
-                strSQL = String.Format("Select * from VELVIRA_Contacts where ContactID = {0} ", ID)
+                strSQL = String.Format("Select * from VELVIRA_Contacts where ContactID = {0} ", ContactID)
 
                 Dim cmd As SqlDataAdapter
                 Dim ds As DataSet

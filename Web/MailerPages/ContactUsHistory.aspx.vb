@@ -65,10 +65,10 @@ Public Class Admin_VELVIRA_ContactUsHistory
             If e.Row.RowType = DataControlRowType.DataRow Then
                 ' Each data row must hold a Button with ID "Button2". Otherwise FindControl
                 ' returns Nothing, and the next line throws and is logged.
-                Dim LinkButton1 As Button = CType(e.Row.FindControl("Button2"), Button)
+                Dim DeleteButton As Button = CType(e.Row.FindControl("Button2"), Button)
                 ' If the user cancels the confirm box, it returns false and no postback, and so no
                 ' delete, happens.
-                LinkButton1.Attributes.Add("onclick", "return confirm('Are you sure you want to Delete?');")
+                DeleteButton.Attributes.Add("onclick", "return confirm('Are you sure you want to Delete?');")
             End If
         Catch ex As Exception
             Dim errID As Integer

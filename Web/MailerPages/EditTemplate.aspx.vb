@@ -12,10 +12,10 @@ Public Class EditTemplate
 
             ' Request.Params gives a string; a missing or non-numeric TemplateID fails this
             ' conversion and is logged below.
-            Dim X As Integer = Request.Params("TemplateID")
+            Dim TemplateID As Integer = Request.Params("TemplateID")
             Dim connectionString As String = ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
             Dim connection = New SqlConnection(connectionString)
-            Dim strsql As String = String.Format("Select * from VELVIRA_Templates where TemplateID = {0} ", X)
+            Dim strsql As String = String.Format("Select * from VELVIRA_Templates where TemplateID = {0} ", TemplateID)
             Dim DA = New SqlDataAdapter(strsql, connection)
             Dim DS = New DataSet
             ' The builder generates the UPDATE that DA.Update runs; this needs the select to
@@ -45,10 +45,10 @@ Public Class EditTemplate
             ' before Editbtn_Click reads them.
             If Not IsPostBack Then
 
-                Dim X As Integer = Request.Params("TemplateID")
+                Dim TemplateID As Integer = Request.Params("TemplateID")
                 Dim connectionString As String = ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
                 Dim connection = New SqlConnection(connectionString)
-                Dim strsql As String = String.Format("Select * from VELVIRA_Templates where TemplateID = {0} ", X)
+                Dim strsql As String = String.Format("Select * from VELVIRA_Templates where TemplateID = {0} ", TemplateID)
                 Dim DA = New SqlDataAdapter(strsql, connection)
                 Dim DS = New DataSet
                 Dim comm As New SqlCommandBuilder(DA)

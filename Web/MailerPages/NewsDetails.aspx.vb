@@ -53,15 +53,15 @@ Public Class NewsDetails
 
                 Dim StrSql As String = "Select * from VELVIRA_NewsHistory where NewsID = @NewsID "
 
-                Dim SqlAdaperAllNews As New SqlClient.SqlDataAdapter(StrSql, DBConn)
-                SqlAdaperAllNews.SelectCommand.Parameters.AddWithValue("@NewsID", NewsID)
+                Dim SqlAdapterAllNews As New SqlClient.SqlDataAdapter(StrSql, DBConn)
+                SqlAdapterAllNews.SelectCommand.Parameters.AddWithValue("@NewsID", NewsID)
 
                 Dim DSAllNews As New DataSet()
 
-                Dim bldCommand As New SqlCommandBuilder(SqlAdaperAllNews)
+                Dim bldCommand As New SqlCommandBuilder(SqlAdapterAllNews)
 
 
-                SqlAdaperAllNews.Fill(DSAllNews)
+                SqlAdapterAllNews.Fill(DSAllNews)
 
                 ' If no newsletter has this NewsID, Rows(0) throws and the user gets the error
                 ' message with a reference number.

@@ -363,7 +363,7 @@ Public Class Register
                         If Not FullAttachmentTmp.Length = 0 Then
                             ' Entries are used exactly as split, so the list must have no spaces
                             ' after the commas.
-                            FullAttachmentArr = FullAttachmentTmp.Split(Char.Parse(",")) 'convert string to array 
+                            FullAttachmentArr = FullAttachmentTmp.Split(","c) 'convert string to array 
                             For z As Integer = 0 To FullAttachmentArr.Length - 1
                                 Dim attFile As Mail.Attachment
                                 ' A missing file throws here, outside the send's Try, so the

@@ -13,8 +13,8 @@ Partial Public Class RegisterConfirm
 
             Dim intRowAffected As Integer
 
-            Dim SqlConn As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
-            SqlCon = New System.Data.SqlClient.SqlConnection(SqlConn)
+            Dim ConnString As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
+            SqlCon = New System.Data.SqlClient.SqlConnection(ConnString)
             Dim SqlCmd As System.Data.SqlClient.SqlCommand
             Dim strSQL As String
 

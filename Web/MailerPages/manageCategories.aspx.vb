@@ -68,10 +68,10 @@ Partial Public Class manageCategories
             ' what releases it.
             SqlCon.Open()
             ' The language ID is the value of the selected list item.
-            Dim languageIndex As Integer = CInt(cmbLanguages.SelectedValue)
+            Dim languageID As Integer = CInt(cmbLanguages.SelectedValue)
             Dim SqlString As String = "Select * from VELVIRA_Categories where Language_ID = @LanguageID"
             Dim oda As New SqlClient.SqlDataAdapter(SqlString, SqlCon)
-            oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageIndex)
+            oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageID)
             Dim ds As New DataSet
             oda.Fill(ds)
             If ds.Tables(0).Rows.Count = 0 Then
@@ -121,10 +121,10 @@ Partial Public Class manageCategories
             ' again for the refill.
             SqlCon.Open()
             cmd.ExecuteNonQuery()
-            Dim languageIndex As Integer = CInt(cmbLanguages.SelectedValue)
+            Dim languageID As Integer = CInt(cmbLanguages.SelectedValue)
             Dim SqlString As String = "Select * from VELVIRA_Categories where Language_ID = @LanguageID"
             Dim oda As New SqlClient.SqlDataAdapter(SqlString, SqlCon)
-            oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageIndex)
+            oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageID)
             Dim ds As New DataSet
             oda.Fill(ds)
             If ds.Tables(0).Rows.Count = 0 Then
@@ -160,12 +160,12 @@ Partial Public Class manageCategories
             Dim ConString As String = System.Configuration.ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
             Dim SqlCon As New SqlClient.SqlConnection(ConString)
             Dim Sq As String
-            Dim languageIndex As Integer = CInt(cmbLanguages.SelectedValue)
+            Dim languageID As Integer = CInt(cmbLanguages.SelectedValue)
             ' The chosen language ID is kept in session state under "LanguageID".
-            Session.Add("LanguageID", languageIndex)
+            Session.Add("LanguageID", languageID)
             Sq = "SELECT dbo.VELVIRA_Categories.* FROM dbo.Language INNER JOIN dbo.VELVIRA_Categories ON dbo.Language.ID = dbo.VELVIRA_Categories.Language_ID where ID = @LanguageID "
             Dim oda As New SqlClient.SqlDataAdapter(Sq, SqlCon)
-            oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageIndex)
+            oda.SelectCommand.Parameters.AddWithValue("@LanguageID", languageID)
             Dim ds As New DataSet
             Dim csbl As New SqlClient.SqlCommandBuilder(oda)
             oda.Fill(ds)

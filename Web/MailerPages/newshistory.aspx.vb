@@ -51,8 +51,8 @@ Public Class NewsHistory
             End If
         Catch ex As Exception
             ' The returned log ID is shown to the user as the reference number.
-            Dim i As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:NewsHistory.aspx:DgNewsHistory_RowDataBound", "VELVIRA User")
-            lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & i.ToString
+            Dim errID As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:NewsHistory.aspx:DgNewsHistory_RowDataBound", "VELVIRA User")
+            lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & errID.ToString
         End Try
     End Sub
 
@@ -84,8 +84,8 @@ Public Class NewsHistory
             conn.Close()
 
         Catch ex As Exception
-            Dim i As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:NewsHistory.aspx:DgNewsHistory_SelectedIndexChanged", "VELVIRA User")
-            lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & i.ToString
+            Dim errID As Integer = ErrorLog.WriteToDataBase_WithReturn_Err_DB_ID(ex.Message, "VELVIRA:NewsHistory.aspx:DgNewsHistory_SelectedIndexChanged", "VELVIRA User")
+            lblMessage.Text = "Sorry...There is an error when try to process your data, Pleas ask the web site admin or try again later.<br>Technical Info No.:" & errID.ToString
         Finally
             If conn IsNot Nothing Then conn.Close()
         End Try

@@ -26,7 +26,7 @@ Public Class Admin_VELVIRA_Unsubscribe
             Dim oCmd As SqlCommand
             Dim sSql As String
             Dim oDR As SqlDataReader
-            Dim I As Integer
+            Dim RowsAffected As Integer
             Dim connStr As String = ConfigurationManager.ConnectionStrings("BEService.Properties.Settings.TalneTixConnectionString").ConnectionString
             MyConnection = New System.Data.SqlClient.SqlConnection(connStr)
             sSql = "select *  From VELVIRA_Subscribers Where EmailAddress = @EmailAddress"
@@ -66,15 +66,15 @@ Public Class Admin_VELVIRA_Unsubscribe
                 sSql = "delete From VELVIRA_SubscriberCategory Where Subscriber_ID = @SubscriberID"
                 oCmd.CommandText = sSql
                 oCmd.Parameters.AddWithValue("@SubscriberID", SubscriberID)
-                I = oCmd.ExecuteNonQuery()
+                RowsAffected = oCmd.ExecuteNonQuery()
 
                 sSql = "delete From VELVIRA_Subscribers Where EmailAddress = @EmailAddress"
                 oCmd.CommandText = sSql
-                I = oCmd.ExecuteNonQuery()
+                RowsAffected = oCmd.ExecuteNonQuery()
 
                 MyConnection.Close()
 
-                If I > 0 Then
+                If RowsAffected > 0 Then
                     lblMessage.Text = "You are unsubcribed succecfully"
                 Else
                     lblMessage.Text = "Error in unsubscribe, may be your E-Mail '" & EmailAddress & "' not in our list of subscribers."
