@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>The VELVIRA admin pages (jobs 10-17), driven through the started site.</summary>
+''' <summary>The VELVIRA admin pages, driven through the started site.</summary>
 Public Class AdminMailerTests
     Private Const Pages As String = "Admin/VELVIRA/"
 
